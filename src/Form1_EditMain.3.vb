@@ -286,7 +286,7 @@ Partial Public Class Form1_EditMain
     ' ! Label [wechsle zum Dienstplan]
     '==========================
     Private Sub Label1_Click(ByVal sender As System.Object, _
-    ByVal e As System.EventArgs)
+    ByVal e As System.EventArgs) Handles Label1.Click
 
         P04_WechselZumDienstplan()
     End Sub
@@ -294,7 +294,7 @@ Partial Public Class Form1_EditMain
     ' ! Label [wechsle zum Dienstplan]
     '=============================
     Private Sub Label12_Click(ByVal sender As System.Object, _
-    ByVal e As System.EventArgs)
+    ByVal e As System.EventArgs) Handles Label12.Click
 
         P04_WechselZumDienstplan()
     End Sub
@@ -303,7 +303,7 @@ Partial Public Class Form1_EditMain
     ' ! Menüleiste [NeuePlanExAnlage]
     '================================
     Private Sub NeuePlanExAnlageToolStripMenuItem_Click(ByVal sender As System.Object, _
-     ByVal e As System.EventArgs)
+     ByVal e As System.EventArgs) Handles NeuePlanExAnlageToolStripMenuItem.Click
 
         P26_MenueNeu(Me)
 
@@ -313,7 +313,7 @@ Partial Public Class Form1_EditMain
     ' ! Menüleiste [PlanExAnlageEinlesen]
     '===================================
     Private Sub PlanExAnlageEinlesenToolStripMenuItem_Click(ByVal sender As System.Object, _
-            ByVal e As System.EventArgs)
+            ByVal e As System.EventArgs) Handles PlanExAnlageEinlesenToolStripMenuItem.Click
 
         P01_AnlageLesenAnzeigen()
 
@@ -323,7 +323,7 @@ Partial Public Class Form1_EditMain
     ' ! Menüleiste [PlanExAnlageSpeichern]
     '====================================
     Private Sub PlanExAnlageSpeichernToolStripMenuItem_Click(ByVal sender As System.Object, _
-              ByVal e As System.EventArgs)
+              ByVal e As System.EventArgs) Handles PlanExAnlageSpeichernToolStripMenuItem.Click
 
         P12_EditBereichFuellen(Me)
         ' Pfad_PlanEx must end with a path separator because it is joined directly. A plan named
@@ -337,7 +337,7 @@ Partial Public Class Form1_EditMain
     ' ! Menüleiste [PlanExAnlageSpeichernUnter]
     '=========================================
     Private Sub PlanExAnlageSpeichernUnterToolStripMenuItem_Click(ByVal sender As System.Object, _
-              ByVal e As System.EventArgs)
+              ByVal e As System.EventArgs) Handles PlanExAnlageSpeichernUnterToolStripMenuItem.Click
 
         P12_EditBereichFuellen(Me)
         SaveFileDialog1.InitialDirectory = Pfad_PlanEx + "Anlagen_20\"
@@ -355,7 +355,7 @@ Partial Public Class Form1_EditMain
     ' ! Menüleiste [PlanExBeenden]
     '============================
     Private Sub BeendenToolStripMenuItem_Click(ByVal sender As System.Object, _
-                   ByVal e As System.EventArgs)
+                   ByVal e As System.EventArgs) Handles BeendenToolStripMenuItem.Click
 
         P99_ProgrammEnde()
         Me.Close()
@@ -366,7 +366,7 @@ Partial Public Class Form1_EditMain
     ' ! Menüleiste [DetailAnzeigeEinschalten]
     '======================================
     Private Sub DetailAnzeigeEinschaltenToolStripMenuItem_Click(ByVal sender As System.Object, _
-    ByVal e As System.EventArgs)
+    ByVal e As System.EventArgs) Handles DetailAnzeigeEinschaltenToolStripMenuItem.Click
 
         ' In VB a String compared with Nothing is also True for "", so the first two tests cover
         ' the same case. A second click while the view is already on only beeps.
@@ -389,7 +389,7 @@ Partial Public Class Form1_EditMain
     ' ! Menüleiste [DetailAnzeigeAusschalten]
     '=======================================
     Private Sub DetailAnzeigeAusschaltenToolStripMenuItem_Click(ByVal sender As System.Object, _
-    ByVal e As System.EventArgs)
+    ByVal e As System.EventArgs) Handles DetailAnzeigeAusschaltenToolStripMenuItem.Click
 
         ' The call is rejected when no plan is loaded or the view is already off.
         If GlAnl_Name = Nothing Or GlAnl_Name = "" Or KzDetailAnzeige = False Then
@@ -411,7 +411,7 @@ Partial Public Class Form1_EditMain
     ' ! Menüleiste [ProgrammEinstellungen]
     '====================================
     Private Sub ProgrammEinstellungenToolStripMenuItem_Click(ByVal sender As System.Object, _
-     ByVal e As System.EventArgs)
+     ByVal e As System.EventArgs) Handles ProgrammEinstellungenToolStripMenuItem.Click
 
         P03_ProgrammEinstellungen()
 
@@ -503,7 +503,7 @@ Partial Public Class Form1_EditMain
     ' ! Menüleste DarkTrain
     '=====================
     Private Sub DarkTrainToolStripMenuItem_Click(ByVal sender As System.Object, _
-             ByVal e As System.EventArgs)
+             ByVal e As System.EventArgs) Handles DarkTrainToolStripMenuItem.Click
 
         ' There is no existence check here; if the target cannot be opened, Process.Start throws.
         System.Diagnostics.Process.Start(Pfad_DarkTr)
@@ -514,7 +514,7 @@ Partial Public Class Form1_EditMain
     ' ! Menüleiste Shop
     '=================
     Private Sub EEPShopToolStripMenuItem_Click(ByVal sender As System.Object, _
-        ByVal e As System.EventArgs)
+        ByVal e As System.EventArgs) Handles EEPShopToolStripMenuItem.Click
 
         System.Diagnostics.Process.Start(Pfad_Shop)
 
@@ -524,7 +524,7 @@ Partial Public Class Form1_EditMain
     ' ! Menüleiste LorvivansHomePage
     '=============================
     Private Sub LorvivansHomePageToolStripMenuItem_Click(ByVal sender As System.Object, _
-    ByVal e As System.EventArgs)
+    ByVal e As System.EventArgs) Handles LorvivansHomePageToolStripMenuItem.Click
 
         System.Diagnostics.Process.Start(Pfad_FM)
 

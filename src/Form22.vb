@@ -13,7 +13,7 @@ Public Class Form22
         '
         Label13.Text = PlanEx_Main.Pgm_Version                          ' Das Symbol anzeigen
         ' Image.FromFile throws if the icon file is missing.
-        PictureBox1.Image = Image.FromFile(PlanEx_Main.Pfad_PlanEx & "Symbole\Sym_Port.jpg")
+        PictureBox1.Image = BildVonDatei(PlanEx_Main.Pfad_PlanEx & "Symbole\Sym_Port.jpg")
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click

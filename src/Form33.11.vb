@@ -25,7 +25,6 @@ Partial Public Class Form33
     ' Struktur Strecke Ausrichtung
 
     ' *** Diplan: Aktuelle X und Y Indices (SteuStreckYInd)
-    Public Shared StY As Short
 
     ''' <summary>
     ''' The caller's counter moves to the next shared-node slot. xK is a Byte, so passing 255 throws

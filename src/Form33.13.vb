@@ -3,7 +3,6 @@ Option Explicit On
 Partial Public Class Form33
 	Inherits System.Windows.Forms.Form
 	
-	Public Shared SprArbInd As Short
 	
 	
 	Private Sub P4303_Prio_Sync()

@@ -62,8 +62,6 @@ Partial Public Class Form33
     Private GleisSymbol As Byte
     Private GleisAusr As Byte
     Private GleisKap As Single
-    Private GleisKapWeicheA As Single
-    Private GleisKapWeicheB As Single
     Private GleisRicht As Char
     Private SteuerGleisZielNr As Int16 = 9101
     Private GBSGleisZielNr As Int16 = 5001

@@ -33,6 +33,7 @@ Partial Public Class Form3_Main
         Dim Frm11 As New Form11
         Frm11.Show()
         Application.DoEvents()
+        P00_TabellenDimensionieren()
 
         ' The Mid$ statement overwrites in place and never lengthens the string, so Anlage_Version
         ' must already be long enough. It writes only as many characters as the replacement has,
@@ -82,13 +83,13 @@ Partial Public Class Form3_Main
         If PruefLoesch = True Then Me.Close()
         P44_ParameterLesen(PruefLoesch, Me)
         'Pictures
-        PictureBox1.Image = System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Sym_Toolbox_05.bmp")
-        PictureBox2.Image = System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Sym_Toolbox_07.bmp")
-        PictureBox3.Image = System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Sym_Toolbox_14.bmp")
-        PictureBox4.Image = System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Sym_Toolbox_08.bmp")
-        GroupBox5.BackgroundImage = System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\BG01.bmp")
-        GroupBox6.BackgroundImage = System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\BG05.bmp")
-        GroupBox8.BackgroundImage = System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\BG04.bmp")
+        PictureBox1.Image = BildVonDatei(Pfad_PlanEx & "Symbole\Sym_Toolbox_05.bmp")
+        PictureBox2.Image = BildVonDatei(Pfad_PlanEx & "Symbole\Sym_Toolbox_07.bmp")
+        PictureBox3.Image = BildVonDatei(Pfad_PlanEx & "Symbole\Sym_Toolbox_14.bmp")
+        PictureBox4.Image = BildVonDatei(Pfad_PlanEx & "Symbole\Sym_Toolbox_08.bmp")
+        GroupBox5.BackgroundImage = BildVonDatei(Pfad_PlanEx & "Symbole\BG01.bmp")
+        GroupBox6.BackgroundImage = BildVonDatei(Pfad_PlanEx & "Symbole\BG05.bmp")
+        GroupBox8.BackgroundImage = BildVonDatei(Pfad_PlanEx & "Symbole\BG04.bmp")
         'HandbuchReader
         P91_HandbuchReader(PruefLoesch, Me)
 
@@ -124,6 +125,7 @@ Partial Public Class Form3_Main
             Me.Refresh()
             KzFehler = True
         Else
+            KzFc = True
             ' Startup stops here when the culture uses "." as decimal separator, so the program
             ' only proceeds under a comma culture.
             If DezTrenn = "." Then
@@ -209,13 +211,13 @@ Partial Public Class Form3_Main
                 DateiName = UCase(aryFi(AL).Extension)
                 If DateiName = ".DEF" Then
                     Dim objReader As StreamReader
-                    objReader = File.OpenText(Pfad_EEP & "\Gleisstile\Gleise\" & aryFi(AL).ToString)
+                    objReader = File.OpenText(Pfad_EEP & "\Gleisstile\Gleise\" & aryFi(AL).Name)
                     ' Reading stops at the ID_CODE line, so a NAME line is only picked up if it
                     ' comes before it. A file without ID_CODE leaves its GleisStileId entry unset.
                     Do While objReader.Peek() > -1
                         ' The line break is added back on purpose. GlIdFinden stops two characters
                         ' before the end to leave out CR and LF.
-                        Suchstring = objReader.ReadLine() & System.Environment.NewLine
+                        Suchstring = objReader.ReadLine() & vbCrLf
                         If Mid$(Suchstring, 1, 4) = "NAME" Then
                             ' Fixed 60-character buffer. The Mid$ statement cannot lengthen it, so
                             ' the name is limited to 60 characters and padded with spaces.

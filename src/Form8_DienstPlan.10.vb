@@ -65,24 +65,24 @@ Partial Public Class Form8_DienstPlan
         ' Bogen becomes the pixel extent P28 scans: 11, 16, 34 or 50 per zoom level.
         Select Case ZoomStufe
             Case 0
-                Ziffernbild_Rot = Bitmap.FromFile(Pfad_PlanEx & "Symbole\Ziffern12_Rot.bmp")
-                Ziffernbild_Blau = Bitmap.FromFile(Pfad_PlanEx & "Symbole\Ziffern12_Blau.bmp")
-                Ziffernbild_Gruen = Bitmap.FromFile(Pfad_PlanEx & "Symbole\Ziffern12_Gruen.bmp")
+                Ziffernbild_Rot = BildVonDatei(Pfad_PlanEx & "Symbole\Ziffern12_Rot.bmp")
+                Ziffernbild_Blau = BildVonDatei(Pfad_PlanEx & "Symbole\Ziffern12_Blau.bmp")
+                Ziffernbild_Gruen = BildVonDatei(Pfad_PlanEx & "Symbole\Ziffern12_Gruen.bmp")
                 Bogen = 11 * 1
             Case 1
-                Ziffernbild_Rot = Bitmap.FromFile(Pfad_PlanEx & "Symbole\Ziffern17_Rot.bmp")
-                Ziffernbild_Blau = Bitmap.FromFile(Pfad_PlanEx & "Symbole\Ziffern17_Blau.bmp")
-                Ziffernbild_Gruen = Bitmap.FromFile(Pfad_PlanEx & "Symbole\Ziffern17_Gruen.bmp")
+                Ziffernbild_Rot = BildVonDatei(Pfad_PlanEx & "Symbole\Ziffern17_Rot.bmp")
+                Ziffernbild_Blau = BildVonDatei(Pfad_PlanEx & "Symbole\Ziffern17_Blau.bmp")
+                Ziffernbild_Gruen = BildVonDatei(Pfad_PlanEx & "Symbole\Ziffern17_Gruen.bmp")
                 Bogen = 8 * 2
             Case 2
-                Ziffernbild_Rot = Bitmap.FromFile(Pfad_PlanEx & "Symbole\Ziffern35_Rot.bmp")
-                Ziffernbild_Blau = Bitmap.FromFile(Pfad_PlanEx & "Symbole\Ziffern35_Blau.bmp")
-                Ziffernbild_Gruen = Bitmap.FromFile(Pfad_PlanEx & "Symbole\Ziffern35_Gruen.bmp")
+                Ziffernbild_Rot = BildVonDatei(Pfad_PlanEx & "Symbole\Ziffern35_Rot.bmp")
+                Ziffernbild_Blau = BildVonDatei(Pfad_PlanEx & "Symbole\Ziffern35_Blau.bmp")
+                Ziffernbild_Gruen = BildVonDatei(Pfad_PlanEx & "Symbole\Ziffern35_Gruen.bmp")
                 Bogen = 17 * 2
             Case Else
-                Ziffernbild_Rot = Bitmap.FromFile(Pfad_PlanEx & "Symbole\Ziffern51_Rot.bmp")
-                Ziffernbild_Blau = Bitmap.FromFile(Pfad_PlanEx & "Symbole\Ziffern51_Blau.bmp")
-                Ziffernbild_Gruen = Bitmap.FromFile(Pfad_PlanEx & "Symbole\Ziffern51_Gruen.bmp")
+                Ziffernbild_Rot = BildVonDatei(Pfad_PlanEx & "Symbole\Ziffern51_Rot.bmp")
+                Ziffernbild_Blau = BildVonDatei(Pfad_PlanEx & "Symbole\Ziffern51_Blau.bmp")
+                Ziffernbild_Gruen = BildVonDatei(Pfad_PlanEx & "Symbole\Ziffern51_Gruen.bmp")
                 Bogen = 25 * 2
 
         End Select
@@ -189,7 +189,7 @@ Partial Public Class Form8_DienstPlan
 
         Select Case ZoomStufe
             Case 0
-                SymNormOriginal = Bitmap.FromFile(Pfad_PlanEx & "Symbole\SymNorm12_Grund.bmp")
+                SymNormOriginal = BildVonDatei(Pfad_PlanEx & "Symbole\SymNorm12_Grund.bmp")
                 Text_unEin = 12
                 StanDi = 12
                 ZiStaxl = 3
@@ -208,7 +208,7 @@ Partial Public Class Form8_DienstPlan
                         ZifAblO = 1
                 End Select
             Case 1
-                SymNormOriginal = Bitmap.FromFile(Pfad_PlanEx & "Symbole\SymNorm17_Grund.bmp")
+                SymNormOriginal = BildVonDatei(Pfad_PlanEx & "Symbole\SymNorm17_Grund.bmp")
                 Text_unEin = 17
                 StanDi = 17
                 ZiStaxl = 5
@@ -224,7 +224,7 @@ Partial Public Class Form8_DienstPlan
                         ZifAblO = 1
                 End Select
             Case 2
-                SymNormOriginal = Bitmap.FromFile(Pfad_PlanEx & "Symbole\SymNorm35_Grund.bmp")
+                SymNormOriginal = BildVonDatei(Pfad_PlanEx & "Symbole\SymNorm35_Grund.bmp")
                 Text_unEin = 35
                 StanDi = 35
                 ZiStaxl = 9
@@ -240,7 +240,7 @@ Partial Public Class Form8_DienstPlan
                         ZifAblO = 2
                 End Select
             Case Else
-                SymNormOriginal = Bitmap.FromFile(Pfad_PlanEx & "Symbole\SymNorm51_Grund.bmp")
+                SymNormOriginal = BildVonDatei(Pfad_PlanEx & "Symbole\SymNorm51_Grund.bmp")
                 Text_unEin = 51
                 StanDi = 51
                 ZiStaxl = 14
@@ -257,7 +257,7 @@ Partial Public Class Form8_DienstPlan
                 End Select
 
         End Select
-        SymNormBlock = Bitmap.FromFile(Pfad_PlanEx & "Symbole\SymNorm51_Grund.bmp")
+        SymNormBlock = BildVonDatei(Pfad_PlanEx & "Symbole\SymNorm51_Grund.bmp")
         zeichnen = Graphics.FromImage(SymNormBlock)
         zeichnen.DrawImage(ZiffernBlock, SySpOfs, 0,
                            New Rectangle(KonvZ11 * (ZiStaxl + 1), 0, ZiStaxl + 1, StanDi), GraphicsUnit.Pixel)

@@ -5,7 +5,7 @@ Partial Public Class Form8_DienstPlan
     Inherits System.Windows.Forms.Form
 
     Private P As PlanEx_Main                    'ist Ersatz für die bisherige globale Deklaration
-    Private DiDetailForm As Form9
+    Private DiDetailForm As New Form9
 
     ''' <summary>
     ''' Byte caps these sizes at 0 to 255. Assigning a larger value raises OverflowException while
@@ -25,8 +25,8 @@ Partial Public Class Form8_DienstPlan
     ''' <summary>
     ''' Declared without a type, so this field is Object and every use of it is late-bound.
     ''' </summary>
-    Private Grau
-    Private Rot
+    Private Grau = Color.Gray
+    Private Rot = Color.Red
     ''' <summary>
     ''' A Char field starts as Chr(0), not a space, so a check for a blank letter will not match
     ''' before assignment.
@@ -94,7 +94,7 @@ Partial Public Class Form8_DienstPlan
     ''' The array is Nothing until it is sized with ReDim. UBound or a loop over it before that
     ''' raises an exception.
     ''' </summary>
-    Private WechselWahl() As String
+    Private WechselWahl(83) As String
     Private KzB13 As Boolean
 
 

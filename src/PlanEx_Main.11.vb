@@ -94,6 +94,24 @@ Partial Public Class PlanEx_Main
     Public Shared DiPla_DimPassZieWeg1 As Byte
     Public Shared DiPla_DimPassZieWeg2 As Byte
 
+    Public Shared DiPla_IndKnoten, DiPla_IndKnoWeg1, DiPla_IndKnoWeg2 As Short
+    Public Shared DiPla_IndWeichen, DiPla_IndWeichWeg1, DiPla_IndWeichWeg2 As Short
+    Public Shared DiPla_IndPassZie, DiPla_IndPassZieWeg1, DiPla_IndPassZieWeg2 As Short
+    Public Shared DiPla_KonfliktWeiSymb(,,), DiPla_KonfliktWeiAusr(,,) As Byte
+
+    ' Gemeinsame (alte) Konflikte je Dienstplanzeile
+    Public Shared DiPla_AnzAltZielGleise() As Byte
+    Public Shared DiPla_AnzGemAltKnotenKonflikte(), DiPla_AnzGemAltWeiKonflikte(), DiPla_AnzGemAltPassZieKonflikte() As Short
+    Public Shared DiPla_DimGemKnoten, DiPla_DimGemWeichen, DiPla_DimGemPassZie As Byte
+    Public Shared DiPla_GemKnotenKonflikte(,), DiPla_GemWeichenKonflikte(,), DiPla_GemPassZieKonflikte(,) As Short
+    Public Shared DiPla_GemWeiKonStat(,), DiPla_GemWeiKonRich(,), DiPla_GemWeiKonVerz(,) As Char
+    Public Shared DiPla_GemWeiKonSymb(,), DiPla_GemWeiKonAusr(,) As Byte
+
+    ' Widersprüche im Dienstplan (Form27)
+    Public Shared DiWid_Index, DiWid_Dimen As Short
+    Public Shared DiWid_DiPlaZeiQ(), DiWid_DiPlaZeiZ() As Byte
+    Public Shared DiWid_DiPlaFilQ(), DiWid_DiPlaFilZ() As String
+
     Public Shared Kno_Ind As Short
     Public Shared Kno_Dim As Short
 

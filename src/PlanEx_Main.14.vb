@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-Partial Public Module PlanEx_Main
+Partial Public Class PlanEx_Main
 
     ''' <summary>
     ''' Appends the timetable sections to the layout file at GlAnl_PfadName in a fixed order. The
@@ -9,7 +9,7 @@ Partial Public Module PlanEx_Main
     ''' dimensions, node and switch references, then one block per timetable entry. KzMeldung = True
     ''' reports the save afterwards.
     ''' </summary>
-    Public Sub P66_DienstPlanErgaenzen(ByVal KzMeldung As Boolean)
+    Public Shared Sub P66_DienstPlanErgaenzen(ByVal KzMeldung As Boolean)
 
         ' FileMode.Append keeps the existing file content and creates the file if it is absent, so
         ' each call adds another full copy of these sections.
@@ -469,4 +469,4 @@ Partial Public Module PlanEx_Main
 
     End Sub
 
-End Module
+End Class

@@ -9,6 +9,12 @@ Partial Public Class PlanEx_Main
     Public Shared StaZi_SigKzFunc() As Boolean
     Public Shared StaZi_SigFunCode(,) As Byte
     Public Shared StaZi_SigFunName(,) As String
+    Public Shared StaZi_GBS_Ausschluss() As Boolean
+    Public Shared StaZi_GBS_Start(), StaZi_GBS_Ziel(), StaZi_GBS_Signal(), StaZi_GBS_RiUm() As Short
+    Public Shared StaZi_GBS_SchaGleisStart(), StaZi_GBS_ZielAuswWeiGl(), StaZi_GBS_ZielAuswWeiNr() As Short
+    Public Shared StaZi_KontaktAdrAnmeld(), StaZi_KontaktAdrAbmeld() As Short
+    Public Shared StaZi_KontRichtAnmeld(), StaZi_KontRichtAbmeld() As Byte
+    Public Shared StaZi_StopSignalNr() As Short
     Public Shared Lat_Ind As Short
     Public Shared Lat_Dim As Short
     Public Shared SBlock_LfdGlNr(,,) As Byte
@@ -31,6 +37,16 @@ Partial Public Class PlanEx_Main
     Public Shared SBlock_Fol_Koa(,,) As Byte
     Public Shared BlockTab_AbzwWinkel(,) As Double
     Public Shared BlockTab_Kruemmung() As Double
+    Public Shared BlockTab_HoehenDiff() As Double                 'Höhenunterschied je KzHoehe (0-4) in cm
+    Public Shared GBlock_LfdGlNr(,,), GBlock_GleisTyp(,,), GBlock_KzHoehe(,,), GBlock_KzWinkel(,,), GBlock_Kruemmung(,,) As Byte
+    Public Shared GBlock_Ext_Anf(,,), GBlock_Ext_End(,,) As Byte
+    Public Shared GBlock_Int_Anf(,,), GBlock_Int_End(,,), GBlock_Int_Abz(,,), GBlock_Int_Koa(,,) As Byte
+    Public Shared GBlock_Fol_Anf(,,), GBlock_Fol_End(,,), GBlock_Fol_Abz(,,), GBlock_Fol_Koa(,,) As Byte
+    Public Shared GBlock_Adresse(,,), GBlock_Laenge(,,) As Single
+    Public Shared GlNrTab(,,), GlNrTab_SK(,,) As Byte
+    Public Shared ParmWinkel As Byte
+    Public Shared GleisTeil_Ind, GleisTeil_Dim As Short           'Gleisteile (Blöcke) der Anlage
+    Public Shared GleisTeilX_Low(), GleisTeilX_High(), GleisTeilY_Low(), GleisTeilY_High() As Byte
 
 
     ''' <summary>

@@ -41,15 +41,15 @@ Partial Public Class PlanEx_Main
         ' every size-indexed array below uses the same order. Base files that are later drawn into
         ' with Graphics.FromImage must not have an indexed pixel format, because GDI+ cannot
         ' create a Graphics object for those.
-        GlSym_Grund(0) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\SymNorm12_Grund.bmp")
-        GlSym_Grund(1) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\SymNorm17_Grund.bmp")
-        GlSym_Grund(2) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\SymNorm35_Grund.bmp")
-        GlSym_Grund(3) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\SymNorm51_Grund.bmp")
+        GlSym_Grund(0) = BildVonDatei(Pfad_PlanEx & "Symbole\SymNorm12_Grund.bmp")
+        GlSym_Grund(1) = BildVonDatei(Pfad_PlanEx & "Symbole\SymNorm17_Grund.bmp")
+        GlSym_Grund(2) = BildVonDatei(Pfad_PlanEx & "Symbole\SymNorm35_Grund.bmp")
+        GlSym_Grund(3) = BildVonDatei(Pfad_PlanEx & "Symbole\SymNorm51_Grund.bmp")
 
-        GlSym_Block(0) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\SymBlock12_Grund.bmp")
-        GlSym_Block(1) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\SymBlock17_Grund.bmp")
-        GlSym_Block(2) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\SymBlock35_Grund.bmp")
-        GlSym_Block(3) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\SymBlock51_Grund.bmp")
+        GlSym_Block(0) = BildVonDatei(Pfad_PlanEx & "Symbole\SymBlock12_Grund.bmp")
+        GlSym_Block(1) = BildVonDatei(Pfad_PlanEx & "Symbole\SymBlock17_Grund.bmp")
+        GlSym_Block(2) = BildVonDatei(Pfad_PlanEx & "Symbole\SymBlock35_Grund.bmp")
+        GlSym_Block(3) = BildVonDatei(Pfad_PlanEx & "Symbole\SymBlock51_Grund.bmp")
 
         ' Each slot gets its own Image from FromFile, not a reference to one loaded base, because
         ' every slot is later drawn into with Graphics.FromImage. A shared instance would make all
@@ -59,22 +59,22 @@ Partial Public Class PlanEx_Main
         ' Changing a bound here must match the cutting loops below and the declared array sizes.
         intLauf1 = 0 : Do
             intLauf2 = 0 : Do
-                GlSym_Bild(0, intLauf1, intLauf2) = System.Drawing.Image.FromFile( _
+                GlSym_Bild(0, intLauf1, intLauf2) = BildVonDatei( _
                     Pfad_PlanEx & "Symbole\SymNorm12_Grund.bmp")
                 intLauf2 = intLauf2 + 1 : Loop Until intLauf2 > 3
 
             intLauf2 = 0 : Do
-                GlSym_Bild(1, intLauf1, intLauf2) = System.Drawing.Image.FromFile( _
+                GlSym_Bild(1, intLauf1, intLauf2) = BildVonDatei( _
                     Pfad_PlanEx & "Symbole\SymNorm17_Grund.bmp")
                 intLauf2 = intLauf2 + 1 : Loop Until intLauf2 > 3
 
             intLauf2 = 0 : Do
-                GlSym_Bild(2, intLauf1, intLauf2) = System.Drawing.Image.FromFile( _
+                GlSym_Bild(2, intLauf1, intLauf2) = BildVonDatei( _
                     Pfad_PlanEx & "Symbole\SymNorm35_Grund.bmp")
                 intLauf2 = intLauf2 + 1 : Loop Until intLauf2 > 3
 
             intLauf2 = 0 : Do
-                GlSym_Bild(3, intLauf1, intLauf2) = System.Drawing.Image.FromFile( _
+                GlSym_Bild(3, intLauf1, intLauf2) = BildVonDatei( _
                         Pfad_PlanEx & "Symbole\SymNorm51_Grund.bmp")
                 intLauf2 = intLauf2 + 1 : Loop Until intLauf2 > 3
 
@@ -84,13 +84,13 @@ Partial Public Class PlanEx_Main
         ' the Fahr strips.
         intLauf1 = 0 : Do
 
-            GlSym_WeiStra(0, intLauf1) = System.Drawing.Image.FromFile( _
+            GlSym_WeiStra(0, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymNorm12_Grund.bmp")
-            GlSym_WeiStra(1, intLauf1) = System.Drawing.Image.FromFile( _
+            GlSym_WeiStra(1, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymNorm17_Grund.bmp")
-            GlSym_WeiStra(2, intLauf1) = System.Drawing.Image.FromFile( _
+            GlSym_WeiStra(2, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymNorm35_Grund.bmp")
-            GlSym_WeiStra(3, intLauf1) = System.Drawing.Image.FromFile( _
+            GlSym_WeiStra(3, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymNorm51_Grund.bmp")
 
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 24
@@ -99,55 +99,55 @@ Partial Public Class PlanEx_Main
         ' the 12-pixel base and have no size index.
         intLauf1 = 0 : Do
 
-            BuGrund(0, intLauf1) = System.Drawing.Image.FromFile( _
+            BuGrund(0, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymNorm12_Grund.bmp")
-            BuStart(0, intLauf1) = System.Drawing.Image.FromFile( _
+            BuStart(0, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymNorm12_Grund.bmp")
-            BuZiel(0, intLauf1) = System.Drawing.Image.FromFile( _
+            BuZiel(0, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymNorm12_Grund.bmp")
-            BuAusschl(0, intLauf1) = System.Drawing.Image.FromFile( _
+            BuAusschl(0, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymNorm12_Grund.bmp")
-            BuBlau(0, intLauf1) = System.Drawing.Image.FromFile( _
-                Pfad_PlanEx & "Symbole\SymNorm12_Grund.bmp")
-
-            BuSteuRot(intLauf1) = System.Drawing.Image.FromFile( _
-                Pfad_PlanEx & "Symbole\SymNorm12_Grund.bmp")
-            BuSteuGruen(intLauf1) = System.Drawing.Image.FromFile( _
-                Pfad_PlanEx & "Symbole\SymNorm12_Grund.bmp")
-            BuSteuBlau(intLauf1) = System.Drawing.Image.FromFile( _
+            BuBlau(0, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymNorm12_Grund.bmp")
 
-            BuGrund(1, intLauf1) = System.Drawing.Image.FromFile( _
+            BuSteuRot(intLauf1) = BildVonDatei( _
+                Pfad_PlanEx & "Symbole\SymNorm12_Grund.bmp")
+            BuSteuGruen(intLauf1) = BildVonDatei( _
+                Pfad_PlanEx & "Symbole\SymNorm12_Grund.bmp")
+            BuSteuBlau(intLauf1) = BildVonDatei( _
+                Pfad_PlanEx & "Symbole\SymNorm12_Grund.bmp")
+
+            BuGrund(1, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymNorm17_Grund.bmp")
-            BuStart(1, intLauf1) = System.Drawing.Image.FromFile( _
+            BuStart(1, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymNorm17_Grund.bmp")
-            BuZiel(1, intLauf1) = System.Drawing.Image.FromFile( _
+            BuZiel(1, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymNorm17_Grund.bmp")
-            BuAusschl(1, intLauf1) = System.Drawing.Image.FromFile( _
+            BuAusschl(1, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymNorm17_Grund.bmp")
-            BuBlau(1, intLauf1) = System.Drawing.Image.FromFile( _
+            BuBlau(1, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymNorm17_Grund.bmp")
 
-            BuGrund(2, intLauf1) = System.Drawing.Image.FromFile( _
+            BuGrund(2, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymNorm35_Grund.bmp")
-            BuStart(2, intLauf1) = System.Drawing.Image.FromFile( _
+            BuStart(2, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymNorm35_Grund.bmp")
-            BuZiel(2, intLauf1) = System.Drawing.Image.FromFile( _
+            BuZiel(2, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymNorm35_Grund.bmp")
-            BuAusschl(2, intLauf1) = System.Drawing.Image.FromFile( _
+            BuAusschl(2, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymNorm35_Grund.bmp")
-            BuBlau(2, intLauf1) = System.Drawing.Image.FromFile( _
+            BuBlau(2, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymNorm35_Grund.bmp")
 
-            BuGrund(3, intLauf1) = System.Drawing.Image.FromFile( _
+            BuGrund(3, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymNorm51_Grund.bmp")
-            BuStart(3, intLauf1) = System.Drawing.Image.FromFile( _
+            BuStart(3, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymNorm51_Grund.bmp")
-            BuZiel(3, intLauf1) = System.Drawing.Image.FromFile( _
+            BuZiel(3, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymNorm51_Grund.bmp")
-            BuAusschl(3, intLauf1) = System.Drawing.Image.FromFile( _
+            BuAusschl(3, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymNorm51_Grund.bmp")
-            BuBlau(3, intLauf1) = System.Drawing.Image.FromFile( _
+            BuBlau(3, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymNorm51_Grund.bmp")
 
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 51
@@ -160,7 +160,7 @@ Partial Public Class PlanEx_Main
         intpos_ly = 0
         intSymbreite = 12 : intSymHoehe = 12
         imgSymbol = _
-            System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Sym_20_Norm12.bmp")
+            BildVonDatei(Pfad_PlanEx & "Symbole\Sym_20_Norm12.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             ' The literal 0 here equals intpos_ly, which is 0 at this point; the following blocks
             ' use the variable.
@@ -175,7 +175,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 16
 
         imgSymbol = _
-               System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Sym_20_Mark12.bmp")
+               BildVonDatei(Pfad_PlanEx & "Symbole\Sym_20_Mark12.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(GlSym_Bild(intpos_ly, intLauf1, 1))
             intposx = intLauf1 * intSymbreite
@@ -184,7 +184,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 16
 
         imgSymbol = _
-             System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Sym_20_Block12.bmp")
+             BildVonDatei(Pfad_PlanEx & "Symbole\Sym_20_Block12.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(GlSym_Bild(intpos_ly, intLauf1, 2))
             intposx = intLauf1 * intSymbreite
@@ -193,7 +193,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 16
 
         imgSymbol = _
-             System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Sym_20_Fehler12.bmp")
+             BildVonDatei(Pfad_PlanEx & "Symbole\Sym_20_Fehler12.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(GlSym_Bild(intpos_ly, intLauf1, 3))
             intposx = intLauf1 * intSymbreite
@@ -204,7 +204,7 @@ Partial Public Class PlanEx_Main
         ' The Fahr strips hold 25 symbols, indices 0 to 24, so at 12 pixels they need a width of
         ' at least 25 × 12 = 300 pixels.
         imgSymbol = _
-             System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Sym_20_Fahr12.bmp")
+             BildVonDatei(Pfad_PlanEx & "Symbole\Sym_20_Fahr12.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(GlSym_WeiStra(intpos_ly, intLauf1))
             intposx = intLauf1 * intSymbreite
@@ -215,7 +215,7 @@ Partial Public Class PlanEx_Main
         ' The Bu strips hold 52 symbols each, indices 0 to 51. At 12 pixels the file must be at
         ' least 52 × 12 = 624 pixels wide.
         imgSymbol = _
-             System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Bu2012Grund.bmp")
+             BildVonDatei(Pfad_PlanEx & "Symbole\Bu2012Grund.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(BuGrund(intpos_ly, intLauf1))
             intposx = intLauf1 * intSymbreite
@@ -224,7 +224,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 51
 
         imgSymbol = _
-            System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Bu2012Start.bmp")
+            BildVonDatei(Pfad_PlanEx & "Symbole\Bu2012Start.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(BuStart(intpos_ly, intLauf1))
             intposx = intLauf1 * intSymbreite
@@ -233,7 +233,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 51
 
         imgSymbol = _
-            System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Bu2012Ziel.bmp")
+            BildVonDatei(Pfad_PlanEx & "Symbole\Bu2012Ziel.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(BuZiel(intpos_ly, intLauf1))
             intposx = intLauf1 * intSymbreite
@@ -242,7 +242,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 51
 
         imgSymbol = _
-            System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Bu2012Ausschl.bmp")
+            BildVonDatei(Pfad_PlanEx & "Symbole\Bu2012Ausschl.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(BuAusschl(intpos_ly, intLauf1))
             intposx = intLauf1 * intSymbreite
@@ -251,7 +251,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 51
 
         imgSymbol = _
-            System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Bu2012Blau.bmp")
+            BildVonDatei(Pfad_PlanEx & "Symbole\Bu2012Blau.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(BuBlau(intpos_ly, intLauf1))
             intposx = intLauf1 * intSymbreite
@@ -262,7 +262,7 @@ Partial Public Class PlanEx_Main
         ' BuSteuRot, BuSteuGruen and BuSteuBlau have no size index and are cut only here, from
         ' 12-pixel strips into 12-pixel bases. The blocks for the larger sizes do not touch them.
         imgSymbol = _
-             System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\BuSteuRot.bmp")
+             BildVonDatei(Pfad_PlanEx & "Symbole\BuSteuRot.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(BuSteuRot(intLauf1))
             intposx = intLauf1 * intSymbreite
@@ -271,7 +271,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 51
 
         imgSymbol = _
-             System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\BuSteuGruen.bmp")
+             BildVonDatei(Pfad_PlanEx & "Symbole\BuSteuGruen.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(BuSteuGruen(intLauf1))
             intposx = intLauf1 * intSymbreite
@@ -280,7 +280,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 51
 
         imgSymbol = _
-             System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\BuSteuBlau.bmp")
+             BildVonDatei(Pfad_PlanEx & "Symbole\BuSteuBlau.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(BuSteuBlau(intLauf1))
             intposx = intLauf1 * intSymbreite
@@ -293,7 +293,7 @@ Partial Public Class PlanEx_Main
         intpos_ly = 1
         intSymbreite = 17 : intSymHoehe = 17
         imgSymbol = _
-            System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Sym_20_Norm17.bmp")
+            BildVonDatei(Pfad_PlanEx & "Symbole\Sym_20_Norm17.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(GlSym_Bild(intpos_ly, intLauf1, 0))
             intposx = intLauf1 * intSymbreite
@@ -302,7 +302,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 16
 
         imgSymbol = _
-               System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Sym_20_Mark17.bmp")
+               BildVonDatei(Pfad_PlanEx & "Symbole\Sym_20_Mark17.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(GlSym_Bild(intpos_ly, intLauf1, 1))
             intposx = intLauf1 * intSymbreite
@@ -311,7 +311,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 16
 
         imgSymbol = _
-             System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Sym_20_Block17.bmp")
+             BildVonDatei(Pfad_PlanEx & "Symbole\Sym_20_Block17.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(GlSym_Bild(intpos_ly, intLauf1, 2))
             intposx = intLauf1 * intSymbreite
@@ -320,7 +320,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 16
 
         imgSymbol = _
-             System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Sym_20_Fehler17.bmp")
+             BildVonDatei(Pfad_PlanEx & "Symbole\Sym_20_Fehler17.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(GlSym_Bild(intpos_ly, intLauf1, 3))
             intposx = intLauf1 * intSymbreite
@@ -329,7 +329,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 16
 
         imgSymbol = _
-             System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Sym_20_Fahr17.bmp")
+             BildVonDatei(Pfad_PlanEx & "Symbole\Sym_20_Fahr17.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(GlSym_WeiStra(intpos_ly, intLauf1))
             intposx = intLauf1 * intSymbreite
@@ -338,7 +338,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 24
 
         imgSymbol = _
-             System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Bu2017Grund.bmp")
+             BildVonDatei(Pfad_PlanEx & "Symbole\Bu2017Grund.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(BuGrund(intpos_ly, intLauf1))
             intposx = intLauf1 * intSymbreite
@@ -347,7 +347,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 51
 
         imgSymbol = _
-            System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Bu2017Start.bmp")
+            BildVonDatei(Pfad_PlanEx & "Symbole\Bu2017Start.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(BuStart(intpos_ly, intLauf1))
             intposx = intLauf1 * intSymbreite
@@ -356,7 +356,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 51
 
         imgSymbol = _
-            System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Bu2017Ziel.bmp")
+            BildVonDatei(Pfad_PlanEx & "Symbole\Bu2017Ziel.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(BuZiel(intpos_ly, intLauf1))
             intposx = intLauf1 * intSymbreite
@@ -365,7 +365,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 51
 
         imgSymbol = _
-            System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Bu2017Ausschl.bmp")
+            BildVonDatei(Pfad_PlanEx & "Symbole\Bu2017Ausschl.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(BuAusschl(intpos_ly, intLauf1))
             intposx = intLauf1 * intSymbreite
@@ -374,7 +374,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 51
 
         imgSymbol = _
-            System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Bu2017Blau.bmp")
+            BildVonDatei(Pfad_PlanEx & "Symbole\Bu2017Blau.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(BuBlau(intpos_ly, intLauf1))
             intposx = intLauf1 * intSymbreite
@@ -387,7 +387,7 @@ Partial Public Class PlanEx_Main
         intpos_ly = 2
         intSymbreite = 35 : intSymHoehe = 35
         imgSymbol = _
-            System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Sym_20_Norm35.bmp")
+            BildVonDatei(Pfad_PlanEx & "Symbole\Sym_20_Norm35.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(GlSym_Bild(intpos_ly, intLauf1, 0))
             intposx = intLauf1 * intSymbreite
@@ -396,7 +396,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 16
 
         imgSymbol = _
-               System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Sym_20_Mark35.bmp")
+               BildVonDatei(Pfad_PlanEx & "Symbole\Sym_20_Mark35.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(GlSym_Bild(intpos_ly, intLauf1, 1))
             intposx = intLauf1 * intSymbreite
@@ -405,7 +405,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 16
 
         imgSymbol = _
-             System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Sym_20_Block35.bmp")
+             BildVonDatei(Pfad_PlanEx & "Symbole\Sym_20_Block35.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(GlSym_Bild(intpos_ly, intLauf1, 2))
             intposx = intLauf1 * intSymbreite
@@ -414,7 +414,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 16
 
         imgSymbol = _
-             System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Sym_20_Fehler35.bmp")
+             BildVonDatei(Pfad_PlanEx & "Symbole\Sym_20_Fehler35.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(GlSym_Bild(intpos_ly, intLauf1, 3))
             intposx = intLauf1 * intSymbreite
@@ -423,7 +423,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 16
 
         imgSymbol = _
-             System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Sym_20_Fahr35.bmp")
+             BildVonDatei(Pfad_PlanEx & "Symbole\Sym_20_Fahr35.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(GlSym_WeiStra(intpos_ly, intLauf1))
             intposx = intLauf1 * intSymbreite
@@ -432,7 +432,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 24
 
         imgSymbol = _
-             System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Bu2035Grund.bmp")
+             BildVonDatei(Pfad_PlanEx & "Symbole\Bu2035Grund.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(BuGrund(intpos_ly, intLauf1))
             intposx = intLauf1 * intSymbreite
@@ -441,7 +441,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 51
 
         imgSymbol = _
-            System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Bu2035Start.bmp")
+            BildVonDatei(Pfad_PlanEx & "Symbole\Bu2035Start.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(BuStart(intpos_ly, intLauf1))
             intposx = intLauf1 * intSymbreite
@@ -450,7 +450,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 51
 
         imgSymbol = _
-            System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Bu2035Ziel.bmp")
+            BildVonDatei(Pfad_PlanEx & "Symbole\Bu2035Ziel.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(BuZiel(intpos_ly, intLauf1))
             intposx = intLauf1 * intSymbreite
@@ -459,7 +459,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 51
 
         imgSymbol = _
-            System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Bu2035Ausschl.bmp")
+            BildVonDatei(Pfad_PlanEx & "Symbole\Bu2035Ausschl.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(BuAusschl(intpos_ly, intLauf1))
             intposx = intLauf1 * intSymbreite
@@ -468,7 +468,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 51
 
         imgSymbol = _
-            System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Bu2035Blau.bmp")
+            BildVonDatei(Pfad_PlanEx & "Symbole\Bu2035Blau.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(BuBlau(intpos_ly, intLauf1))
             intposx = intLauf1 * intSymbreite
@@ -481,7 +481,7 @@ Partial Public Class PlanEx_Main
         intpos_ly = 3
         intSymbreite = 51 : intSymHoehe = 51
         imgSymbol = _
-            System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Sym_20_Norm51.bmp")
+            BildVonDatei(Pfad_PlanEx & "Symbole\Sym_20_Norm51.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(GlSym_Bild(intpos_ly, intLauf1, 0))
             intposx = intLauf1 * intSymbreite
@@ -490,7 +490,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 16
 
         imgSymbol = _
-               System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Sym_20_Mark51.bmp")
+               BildVonDatei(Pfad_PlanEx & "Symbole\Sym_20_Mark51.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(GlSym_Bild(intpos_ly, intLauf1, 1))
             intposx = intLauf1 * intSymbreite
@@ -499,7 +499,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 16
 
         imgSymbol = _
-             System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Sym_20_Block51.bmp")
+             BildVonDatei(Pfad_PlanEx & "Symbole\Sym_20_Block51.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(GlSym_Bild(intpos_ly, intLauf1, 2))
             intposx = intLauf1 * intSymbreite
@@ -508,7 +508,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 16
 
         imgSymbol = _
-             System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Sym_20_Fehler51.bmp")
+             BildVonDatei(Pfad_PlanEx & "Symbole\Sym_20_Fehler51.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(GlSym_Bild(intpos_ly, intLauf1, 3))
             intposx = intLauf1 * intSymbreite
@@ -517,7 +517,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 16
 
         imgSymbol = _
-             System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Sym_20_Fahr51.bmp")
+             BildVonDatei(Pfad_PlanEx & "Symbole\Sym_20_Fahr51.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(GlSym_WeiStra(intpos_ly, intLauf1))
             intposx = intLauf1 * intSymbreite
@@ -526,7 +526,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 24
 
         imgSymbol = _
-             System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Bu2051Grund.bmp")
+             BildVonDatei(Pfad_PlanEx & "Symbole\Bu2051Grund.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(BuGrund(intpos_ly, intLauf1))
             intposx = intLauf1 * intSymbreite
@@ -535,7 +535,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 51
 
         imgSymbol = _
-            System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Bu2051Start.bmp")
+            BildVonDatei(Pfad_PlanEx & "Symbole\Bu2051Start.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(BuStart(intpos_ly, intLauf1))
             intposx = intLauf1 * intSymbreite
@@ -544,7 +544,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 51
 
         imgSymbol = _
-            System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Bu2051Ziel.bmp")
+            BildVonDatei(Pfad_PlanEx & "Symbole\Bu2051Ziel.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(BuZiel(intpos_ly, intLauf1))
             intposx = intLauf1 * intSymbreite
@@ -553,7 +553,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 51
 
         imgSymbol = _
-            System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Bu2051Ausschl.bmp")
+            BildVonDatei(Pfad_PlanEx & "Symbole\Bu2051Ausschl.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(BuAusschl(intpos_ly, intLauf1))
             intposx = intLauf1 * intSymbreite
@@ -562,7 +562,7 @@ Partial Public Class PlanEx_Main
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 51
 
         imgSymbol = _
-            System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\Bu2051Blau.bmp")
+            BildVonDatei(Pfad_PlanEx & "Symbole\Bu2051Blau.bmp")
         intLauf1 = 0 : Do                           ' Kopiere Symbol in Balken
             gs = Graphics.FromImage(BuBlau(intpos_ly, intLauf1))
             intposx = intLauf1 * intSymbreite
@@ -575,38 +575,38 @@ Partial Public Class PlanEx_Main
         ' KoSym_Bild(direction, state): state 0 loads the KopNorm files and state 1 the KopMark
         ' files. The direction order is the four diagonals followed by Links, Oben, Rechts and
         ' Unten, and it must be the same for both states.
-        KoSym_Bild(0, 0) = System.Drawing.Image.FromFile( _
+        KoSym_Bild(0, 0) = BildVonDatei( _
             Pfad_PlanEx & "Symbole\KopNorm_Diag_Links_Oben.bmp")
-        KoSym_Bild(1, 0) = System.Drawing.Image.FromFile( _
+        KoSym_Bild(1, 0) = BildVonDatei( _
             Pfad_PlanEx & "Symbole\KopNorm_Diag_Rechts_Oben.bmp")
-        KoSym_Bild(2, 0) = System.Drawing.Image.FromFile( _
+        KoSym_Bild(2, 0) = BildVonDatei( _
             Pfad_PlanEx & "Symbole\KopNorm_Diag_Links_Unten.bmp")
-        KoSym_Bild(3, 0) = System.Drawing.Image.FromFile( _
+        KoSym_Bild(3, 0) = BildVonDatei( _
             Pfad_PlanEx & "Symbole\KopNorm_Diag_Rechts_Unten.bmp")
-        KoSym_Bild(4, 0) = System.Drawing.Image.FromFile( _
+        KoSym_Bild(4, 0) = BildVonDatei( _
             Pfad_PlanEx & "Symbole\KopNorm_Links.bmp")
-        KoSym_Bild(5, 0) = System.Drawing.Image.FromFile( _
+        KoSym_Bild(5, 0) = BildVonDatei( _
             Pfad_PlanEx & "Symbole\KopNorm_Oben.bmp")
-        KoSym_Bild(6, 0) = System.Drawing.Image.FromFile( _
+        KoSym_Bild(6, 0) = BildVonDatei( _
             Pfad_PlanEx & "Symbole\KopNorm_Rechts.bmp")
-        KoSym_Bild(7, 0) = System.Drawing.Image.FromFile( _
+        KoSym_Bild(7, 0) = BildVonDatei( _
             Pfad_PlanEx & "Symbole\KopNorm_Unten.bmp")
 
-        KoSym_Bild(0, 1) = System.Drawing.Image.FromFile( _
+        KoSym_Bild(0, 1) = BildVonDatei( _
             Pfad_PlanEx & "Symbole\KopMark_Diag_Links_Oben.bmp")
-        KoSym_Bild(1, 1) = System.Drawing.Image.FromFile( _
+        KoSym_Bild(1, 1) = BildVonDatei( _
             Pfad_PlanEx & "Symbole\KopMark_Diag_Rechts_Oben.bmp")
-        KoSym_Bild(2, 1) = System.Drawing.Image.FromFile( _
+        KoSym_Bild(2, 1) = BildVonDatei( _
             Pfad_PlanEx & "Symbole\KopMark_Diag_Links_Unten.bmp")
-        KoSym_Bild(3, 1) = System.Drawing.Image.FromFile( _
+        KoSym_Bild(3, 1) = BildVonDatei( _
             Pfad_PlanEx & "Symbole\KopMark_Diag_Rechts_Unten.bmp")
-        KoSym_Bild(4, 1) = System.Drawing.Image.FromFile( _
+        KoSym_Bild(4, 1) = BildVonDatei( _
             Pfad_PlanEx & "Symbole\KopMark_Links.bmp")
-        KoSym_Bild(5, 1) = System.Drawing.Image.FromFile( _
+        KoSym_Bild(5, 1) = BildVonDatei( _
             Pfad_PlanEx & "Symbole\KopMark_Oben.bmp")
-        KoSym_Bild(6, 1) = System.Drawing.Image.FromFile( _
+        KoSym_Bild(6, 1) = BildVonDatei( _
             Pfad_PlanEx & "Symbole\KopMark_Rechts.bmp")
-        KoSym_Bild(7, 1) = System.Drawing.Image.FromFile( _
+        KoSym_Bild(7, 1) = BildVonDatei( _
             Pfad_PlanEx & "Symbole\KopMark_Unten.bmp")
 #End Region
 
@@ -615,48 +615,48 @@ Partial Public Class PlanEx_Main
         ' end up with the same image. The rotation loop assumes exactly the row indices 0 to 13
         ' used here.
         intlauf1 = 0 : Do
-            DrSym_Bild(0, intLauf1) = System.Drawing.Image.FromFile( _
+            DrSym_Bild(0, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymDreh_Gerade.bmp")
-            DrSym_Bild(1, intLauf1) = System.Drawing.Image.FromFile( _
+            DrSym_Bild(1, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymDreh_Bogen.bmp")
-            DrSym_Bild(2, intLauf1) = System.Drawing.Image.FromFile( _
+            DrSym_Bild(2, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymDreh_Diag_Diagonal.bmp")
-            DrSym_Bild(3, intLauf1) = System.Drawing.Image.FromFile( _
+            DrSym_Bild(3, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymDreh_Ende.bmp")
-            DrSym_Bild(4, intLauf1) = System.Drawing.Image.FromFile( _
+            DrSym_Bild(4, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymDreh_Abzw_Gerade.bmp")
-            DrSym_Bild(5, intLauf1) = System.Drawing.Image.FromFile( _
+            DrSym_Bild(5, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymDreh_Abzw_Diagonal.bmp")
-            DrSym_Bild(6, intLauf1) = System.Drawing.Image.FromFile( _
+            DrSym_Bild(6, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymDreh_Dreiweg.bmp")
-            DrSym_Bild(7, intLauf1) = System.Drawing.Image.FromFile( _
+            DrSym_Bild(7, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymDreh_Verzweig.bmp")
-            DrSym_Bild(8, intLauf1) = System.Drawing.Image.FromFile( _
+            DrSym_Bild(8, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymDreh_Kreuz.bmp")
-            DrSym_Bild(9, intLauf1) = System.Drawing.Image.FromFile( _
+            DrSym_Bild(9, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymDreh_EKW.bmp")
-            DrSym_Bild(10, intLauf1) = System.Drawing.Image.FromFile( _
+            DrSym_Bild(10, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymDreh_DKW.bmp")
-            DrSym_Bild(11, intLauf1) = System.Drawing.Image.FromFile( _
+            DrSym_Bild(11, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymDreh_DiagKreuz.bmp")
-            DrSym_Bild(12, intLauf1) = System.Drawing.Image.FromFile( _
+            DrSym_Bild(12, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymDreh_Signal.bmp")
-            DrSym_Bild(13, intLauf1) = System.Drawing.Image.FromFile( _
+            DrSym_Bild(13, intLauf1) = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymDreh_Signal_OhneRiUm.bmp")
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 3
         ' These single images have no direction index and are not part of the rotation loop.
-        DrSym_Grund = System.Drawing.Image.FromFile( _
+        DrSym_Grund = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymDreh_Grund.bmp")
-        DrSym_KippHori = System.Drawing.Image.FromFile( _
+        DrSym_KippHori = BildVonDatei( _
                 Pfad_PlanEx & "Symbole\SymDreh_Kippen_Hori.bmp")
-        DrSym_KippVert = System.Drawing.Image.FromFile( _
+        DrSym_KippVert = BildVonDatei( _
                Pfad_PlanEx & "Symbole\SymDreh_Kippen_Vert.bmp")
 
         ' GlSym_Steu(0..12, 0..1) gets a separate 35-pixel base for each symbol and set, because
         ' each one is drawn into below.
         intLauf1 = 0 : Do                           ' Initialisiere Steuerung
             intlauf2 = 0 : Do
-                GlSym_Steu(intLauf1, intLauf2) = System.Drawing.Image.FromFile( _
+                GlSym_Steu(intLauf1, intLauf2) = BildVonDatei( _
                     Pfad_PlanEx & "Symbole\SymNorm35_Grund.bmp")
             intlauf2 = intlauf2 + 1 : Loop Until intlauf2 > 1
         intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 12
@@ -665,7 +665,7 @@ Partial Public Class PlanEx_Main
         ' the size levels above.
         intSymbreite = 35 : intSymHoehe = 35
         imgSymbol = _
-               System.Drawing.Bitmap.FromFile(Pfad_PlanEx & "Symbole\SteuStreck20.bmp")
+               BildVonDatei(Pfad_PlanEx & "Symbole\SteuStreck20.bmp")
         intlauf2 = 0 : Do
             intLauf1 = 0 : Do                       ' Kopiere Symbol in Balken
                 gs = Graphics.FromImage(GlSym_Steu(intLauf1, intlauf2))
@@ -681,149 +681,149 @@ Partial Public Class PlanEx_Main
 
         ' GlSym_Temp 0 to 3 hold one base per size level. Slot 4 is the SymDreh base used as the
         ' working buffer in the rotation loop below, so it must be loaded before that loop runs.
-        GlSym_Temp(0) = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        GlSym_Temp(0) = BildVonDatei(Pfad_PlanEx & _
             "Symbole\SymNorm12_Grund.bmp")
-        GlSym_Temp(1) = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        GlSym_Temp(1) = BildVonDatei(Pfad_PlanEx & _
             "Symbole\SymNorm17_Grund.bmp")
-        GlSym_Temp(2) = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        GlSym_Temp(2) = BildVonDatei(Pfad_PlanEx & _
             "Symbole\SymNorm35_Grund.bmp")
-        GlSym_Temp(3) = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        GlSym_Temp(3) = BildVonDatei(Pfad_PlanEx & _
             "Symbole\SymNorm51_Grund.bmp")
-        GlSym_Temp(4) = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        GlSym_Temp(4) = BildVonDatei(Pfad_PlanEx & _
             "Symbole\SymDreh_Grund.bmp")
 
         ' Most toolbar images come as Aktiv/Deakt or Aktiv/Inakt pairs, loaded straight from file
         ' and not cut from strips. The Loesch pair reads SymMark_Loesch for the active and
         ' SymNorm_Loesch for the inactive state.
-        Sym_ZoomPlus_Aktiv = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        Sym_ZoomPlus_Aktiv = BildVonDatei(Pfad_PlanEx & _
             "Symbole\Sym_Zoom_Plus_Aktiv.bmp")
-        Sym_ZoomMinus_Aktiv = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        Sym_ZoomMinus_Aktiv = BildVonDatei(Pfad_PlanEx & _
             "Symbole\Sym_Zoom_Minus_Aktiv.bmp")
-        Sym_ZoomPlus_Deakt = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        Sym_ZoomPlus_Deakt = BildVonDatei(Pfad_PlanEx & _
             "Symbole\Sym_Zoom_Plus_Deakt.bmp")
-        Sym_ZoomMinus_Deakt = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        Sym_ZoomMinus_Deakt = BildVonDatei(Pfad_PlanEx & _
             "Symbole\Sym_Zoom_Minus_Deakt.bmp")
-        Sym_Loesch_Aktiv = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        Sym_Loesch_Aktiv = BildVonDatei(Pfad_PlanEx & _
             "Symbole\SymMark_Loesch.bmp")
-        Sym_Loesch_Deakt = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        Sym_Loesch_Deakt = BildVonDatei(Pfad_PlanEx & _
             "Symbole\SymNorm_Loesch.bmp")
-        Sym_StaZiLoesch_Aktiv = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        Sym_StaZiLoesch_Aktiv = BildVonDatei(Pfad_PlanEx & _
             "Symbole\Sym_StaZiLoesch_Aktiv.bmp")
-        Sym_StaZiLoesch_Deakt = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        Sym_StaZiLoesch_Deakt = BildVonDatei(Pfad_PlanEx & _
             "Symbole\Sym_StaZiLoesch_Deakt.bmp")
-        Sym_DieZeiAend_Aktiv = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        Sym_DieZeiAend_Aktiv = BildVonDatei(Pfad_PlanEx & _
             "Symbole\Sym_DieZeiAend_Aktiv.bmp")
-        Sym_DieZeiAend_Deakt = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        Sym_DieZeiAend_Deakt = BildVonDatei(Pfad_PlanEx & _
             "Symbole\Sym_DieZeiAend_Deakt.bmp")
-        Sym_Ausricht_Aktiv = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        Sym_Ausricht_Aktiv = BildVonDatei(Pfad_PlanEx & _
             "Symbole\SymAusAktiv.bmp")
-        Sym_Ausricht_Deakt = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        Sym_Ausricht_Deakt = BildVonDatei(Pfad_PlanEx & _
             "Symbole\SymAusDeakt.bmp")
-        Sym_Zug_Aktiv = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        Sym_Zug_Aktiv = BildVonDatei(Pfad_PlanEx & _
             "Symbole\SymZugAktiv.bmp")
-        Sym_Zug_Deakt = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        Sym_Zug_Deakt = BildVonDatei(Pfad_PlanEx & _
             "Symbole\SymZugDeakt.bmp")
-        Sym_Funkt_Export = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        Sym_Funkt_Export = BildVonDatei(Pfad_PlanEx & _
             "Symbole\Sym_Toolbox_06.bmp")
-        Sym_Funkt_Automatik = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        Sym_Funkt_Automatik = BildVonDatei(Pfad_PlanEx & _
             "Symbole\Sym_Toolbox_11.bmp")
-        Sym_DiZeile_Move_Aktiv = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        Sym_DiZeile_Move_Aktiv = BildVonDatei(Pfad_PlanEx & _
             "Symbole\SymDiPla_Move.bmp")
-        Sym_DiZeile_Move_Inakt = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        Sym_DiZeile_Move_Inakt = BildVonDatei(Pfad_PlanEx & _
             "Symbole\SymDiPla_Move_Inakt.bmp")
-        Sym_DiPlan_Analyse_Aktiv = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        Sym_DiPlan_Analyse_Aktiv = BildVonDatei(Pfad_PlanEx & _
             "Symbole\SymDiPla_Analyse_Aktiv.bmp")
-        Sym_DiPlan_Analyse_Inakt = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        Sym_DiPlan_Analyse_Inakt = BildVonDatei(Pfad_PlanEx & _
             "Symbole\SymDiPla_Analyse_Inakt.bmp")
-        FahrStrIna_L = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        FahrStrIna_L = BildVonDatei(Pfad_PlanEx & _
             "Symbole\FaStrIna_L.bmp")
-        FahrStrIna_M = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        FahrStrIna_M = BildVonDatei(Pfad_PlanEx & _
             "Symbole\FaStrIna_M.bmp")
-        FahrStrIna_R = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        FahrStrIna_R = BildVonDatei(Pfad_PlanEx & _
             "Symbole\FaStrIna_R.bmp")
-        FahrStrAkt_L = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        FahrStrAkt_L = BildVonDatei(Pfad_PlanEx & _
             "Symbole\FaStrAkt_L.bmp")
-        FahrStrAkt_M = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        FahrStrAkt_M = BildVonDatei(Pfad_PlanEx & _
             "Symbole\FaStrAkt_M.bmp")
-        FahrStrAkt_R = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        FahrStrAkt_R = BildVonDatei(Pfad_PlanEx & _
             "Symbole\FaStrAkt_R.bmp")
-        FahrStrAus_L = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        FahrStrAus_L = BildVonDatei(Pfad_PlanEx & _
             "Symbole\FaStrAus_L.bmp")
-        FahrStrAus_M = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        FahrStrAus_M = BildVonDatei(Pfad_PlanEx & _
             "Symbole\FaStrAus_M.bmp")
-        FahrStrAus_R = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        FahrStrAus_R = BildVonDatei(Pfad_PlanEx & _
             "Symbole\FaStrAus_R.bmp")
 
-        ZielKonfliktAnzeigeAktiv = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        ZielKonfliktAnzeigeAktiv = BildVonDatei(Pfad_PlanEx & _
             "Symbole\Sym_WeiKonf_Aktiv.bmp")
-        ZielKonfliktAnzeigeInaktiv = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        ZielKonfliktAnzeigeInaktiv = BildVonDatei(Pfad_PlanEx & _
             "Symbole\Sym_WeiKonf_Inaktiv.bmp")
-        ZielKonfliktAnzeigeAnzLoe = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        ZielKonfliktAnzeigeAnzLoe = BildVonDatei(Pfad_PlanEx & _
             "Symbole\Sym_WeiKonf_AnzLoe.bmp")
-        WeichenAnzeigeAktiv = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        WeichenAnzeigeAktiv = BildVonDatei(Pfad_PlanEx & _
             "Symbole\Sym_Weichen_Aktiv.bmp")
-        WeichenAnzeigeInaktiv = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        WeichenAnzeigeInaktiv = BildVonDatei(Pfad_PlanEx & _
             "Symbole\Sym_Weichen_Inaktiv.bmp")
-        WeichenAnzeigeLoeschen = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        WeichenAnzeigeLoeschen = BildVonDatei(Pfad_PlanEx & _
             "Symbole\Sym_Weichen_AnzLoe.bmp")
-        ZielKnotenAnzeigeAktiv = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        ZielKnotenAnzeigeAktiv = BildVonDatei(Pfad_PlanEx & _
             "Symbole\Sym_Knoten_Aktiv.bmp")
-        ZielKnotenAnzeigeInaktiv = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        ZielKnotenAnzeigeInaktiv = BildVonDatei(Pfad_PlanEx & _
             "Symbole\Sym_Knoten_Inaktiv.bmp")
-        ZielKnotenAnzeigeAnzLoe = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        ZielKnotenAnzeigeAnzLoe = BildVonDatei(Pfad_PlanEx & _
             "Symbole\Sym_Knoten_AnzLoe.bmp")
 
         ' The Signal and Bock direction images are separate fields per size (51, 35, 17, 12), not
         ' an array, so adding a size means adding fields here.
-        SigRicht51_WestOst = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        SigRicht51_WestOst = BildVonDatei(Pfad_PlanEx & _
             "Symbole\SigRicht51_WestOst.bmp")
-        SigRicht51_OstWest = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        SigRicht51_OstWest = BildVonDatei(Pfad_PlanEx & _
             "Symbole\SigRicht51_OstWest.bmp")
-        SigRicht35_WestOst = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        SigRicht35_WestOst = BildVonDatei(Pfad_PlanEx & _
             "Symbole\SigRicht35_WestOst.bmp")
-        SigRicht35_OstWest = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        SigRicht35_OstWest = BildVonDatei(Pfad_PlanEx & _
             "Symbole\SigRicht35_OstWest.bmp")
-        SigRicht17_WestOst = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        SigRicht17_WestOst = BildVonDatei(Pfad_PlanEx & _
             "Symbole\SigRicht17_WestOst.bmp")
-        SigRicht17_OstWest = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        SigRicht17_OstWest = BildVonDatei(Pfad_PlanEx & _
             "Symbole\SigRicht17_OstWest.bmp")
-        SigRicht12_WestOst = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        SigRicht12_WestOst = BildVonDatei(Pfad_PlanEx & _
             "Symbole\SigRicht12_WestOst.bmp")
-        SigRicht12_OstWest = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        SigRicht12_OstWest = BildVonDatei(Pfad_PlanEx & _
             "Symbole\SigRicht12_OstWest.bmp")
 
-        BockRicht51_WestOst = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        BockRicht51_WestOst = BildVonDatei(Pfad_PlanEx & _
             "Symbole\BockRicht51_WestOst.bmp")
-        BockRicht51_OstWest = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        BockRicht51_OstWest = BildVonDatei(Pfad_PlanEx & _
             "Symbole\BockRicht51_OstWest.bmp")
-        BockRicht35_WestOst = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        BockRicht35_WestOst = BildVonDatei(Pfad_PlanEx & _
             "Symbole\BockRicht35_WestOst.bmp")
-        BockRicht35_OstWest = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        BockRicht35_OstWest = BildVonDatei(Pfad_PlanEx & _
             "Symbole\BockRicht35_OstWest.bmp")
-        BockRicht17_WestOst = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        BockRicht17_WestOst = BildVonDatei(Pfad_PlanEx & _
             "Symbole\BockRicht17_WestOst.bmp")
-        BockRicht17_OstWest = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        BockRicht17_OstWest = BildVonDatei(Pfad_PlanEx & _
             "Symbole\BockRicht17_OstWest.bmp")
-        BockRicht12_WestOst = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        BockRicht12_WestOst = BildVonDatei(Pfad_PlanEx & _
             "Symbole\BockRicht12_WestOst.bmp")
-        BockRicht12_OstWest = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        BockRicht12_OstWest = BildVonDatei(Pfad_PlanEx & _
             "Symbole\BockRicht12_OstWest.bmp")
 
-        Pfeil_links_Aktiv = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        Pfeil_links_Aktiv = BildVonDatei(Pfad_PlanEx & _
             "Symbole\Pfeil_links_Aktiv.bmp")
-        Pfeil_links_Deakt = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        Pfeil_links_Deakt = BildVonDatei(Pfad_PlanEx & _
             "Symbole\Pfeil_links_Deakt.bmp")
-        Pfeil_rechts_Aktiv = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        Pfeil_rechts_Aktiv = BildVonDatei(Pfad_PlanEx & _
             "Symbole\Pfeil_rechts_Aktiv.bmp")
-        Pfeil_rechts_Deakt = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        Pfeil_rechts_Deakt = BildVonDatei(Pfad_PlanEx & _
             "Symbole\Pfeil_rechts_Deakt.bmp")
-        Pfeil_oben_Aktiv = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        Pfeil_oben_Aktiv = BildVonDatei(Pfad_PlanEx & _
             "Symbole\Pfeil_oben_Aktiv.bmp")
-        Pfeil_oben_Deakt = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        Pfeil_oben_Deakt = BildVonDatei(Pfad_PlanEx & _
             "Symbole\Pfeil_oben_Deakt.bmp")
-        Pfeil_unten_Aktiv = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        Pfeil_unten_Aktiv = BildVonDatei(Pfad_PlanEx & _
             "Symbole\Pfeil_unten_Aktiv.bmp")
-        Pfeil_unten_Deakt = System.Drawing.Image.FromFile(Pfad_PlanEx & _
+        Pfeil_unten_Deakt = BildVonDatei(Pfad_PlanEx & _
             "Symbole\Pfeil_unten_Deakt.bmp")
 
         ' Slot 0 means no offset. Slots 1 and 3 form a negated pair, and so do slots 2 and 4. For

@@ -39,8 +39,19 @@ Partial Public Class PlanEx_Main
     Public Shared GlAnl_Laterne(,) As String                      'ABCD bei Signal (8 Stück)
     Public Shared GlAnl_DKWLat(,) As Char                         'Kz, welches DKW Laterne 1/2/A
     Public Shared GlAnl_DKWLatNr(,) As Short                      'Nr. des DKW, dem das Signal bel. ist
+    Public Shared GlAnl_GleisNummer(,) As Short                   'Gleisnummer in der Anlage
+    Public Shared GlAnl_GleisNrBlock(,) As Short                  'erste Gleisnummer im Block
+    Public Shared GlAnl_LfdWeicheId(,) As Short                   'laufende Weichen-Nummer
+    Public Shared GlAnl_Knoten(,) As String                       'vier Knotennummern je 3 Zeichen, "---" = frei
+    Public Shared GlAnl_Ziel(,) As Boolean                        'Kz Zielgleis
+    Public Shared GlAnl_WendeGleis(,) As Boolean                  'Kz Wendegleis
+    Public Shared GlAnl_ZielKonflikt(,) As Boolean                'Kz Zielkonflikt
+    Public Shared GlAnl_GBS_FreiKo(,) As Byte                     'GBS: Gleis verarbeitet
+    Public Shared GlAnl_GBS_ResKon(,) As Byte                     'GBS: reservierter Kontakt
+    Public Shared GlAnl_GBS_Symbol(,) As Short                    'GBS: Index auf GBS-Symbol-Liste
     Public Shared Glx_Low, Glx_High, Gly_Low, Gly_High As Byte   'Min./Max.-Wert x-, y-Richtung
     Public Shared Posx, Posy As Byte                              'x-, y-Position einer Quadr.
+    Public Shared Posx_Alt, Posy_Alt As Byte                      'vorherige x-, y-Position
     Public Shared GlAnl_AnzGleiseAkt As Short                     'Anzahl Streckengleise
 #End Region
 

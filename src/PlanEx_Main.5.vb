@@ -10,6 +10,10 @@ Partial Public Class PlanEx_Main
     'Globale Variable für Lizenzdaten
 
     Public Shared GlSym_Block() As Image
+    Public Shared GlSym_Steu(,) As Image                          'Steuergleis-Symbole (0-12, 0-1)
+    Public Shared GlSym_WeiStra(,) As Image                       'Weichenstraßen-Symbole (Zoom, 0-24)
+    Public Shared BuGrund(,), BuStart(,), BuZiel(,), BuAusschl(,), BuBlau(,) As Image  'Ziffernbalken (Zoom, 0-51)
+    Public Shared BuSteuRot(), BuSteuGruen(), BuSteuBlau() As Image                   'Steuerziffern 12 Pixel (0-51)
     Public Shared BloZix As Byte, BloZiy As Byte
 
 
@@ -113,15 +117,15 @@ Partial Public Class PlanEx_Main
         LizKennung += Hex(My.Computer.Info.InstalledUICulture.GetHashCode)
         LizKennung += Hex(My.Computer.Info.OSVersion.GetHashCode)
 
-        LizKennung += Hex(My.Computer.FileSystem.GetDriveInfo(Environ("SYSTEMDRIVE")).TotalSize.GetHashCode)
+        LizKennung += Hex(My.Computer.FileSystem.GetDriveInfo(Environ("SYSTEMDRIVE") & IO.Path.DirectorySeparatorChar).TotalSize.GetHashCode)
 
         LizKennung += Hex(My.User.Name.GetHashCode)
         LizKennung += Hex(My.User.CurrentPrincipal.Identity.Name.GetHashCode)
         LizKennung += Hex(My.User.IsAuthenticated.GetHashCode)
 
-        LizKennung += Hex(Environ("SYSTEMROOT").GetHashCode)
-        LizKennung += Hex(Environ("NUMBER_OF_PROCESSORS").GetHashCode)
-        LizKennung += Hex(Environ("PROCESSOR_ARCHITECTURE").GetHashCode)
+        LizKennung += Hex((Environ("SYSTEMROOT") & "").GetHashCode)
+        LizKennung += Hex((Environ("NUMBER_OF_PROCESSORS") & "").GetHashCode)
+        LizKennung += Hex((Environ("PROCESSOR_ARCHITECTURE") & "").GetHashCode)
 
         ' The last part is the hash of everything collected so far, so a change in any earlier
         ' part also changes this tail.
@@ -318,15 +322,15 @@ Partial Public Class PlanEx_Main
         LizKennung += Hex(My.Computer.Info.InstalledUICulture.GetHashCode)
         LizKennung += Hex(My.Computer.Info.OSVersion.GetHashCode)
 
-        LizKennung += Hex(My.Computer.FileSystem.GetDriveInfo(Environ("SYSTEMDRIVE")).TotalSize.GetHashCode)
+        LizKennung += Hex(My.Computer.FileSystem.GetDriveInfo(Environ("SYSTEMDRIVE") & IO.Path.DirectorySeparatorChar).TotalSize.GetHashCode)
 
         LizKennung += Hex(My.User.Name.GetHashCode)
         LizKennung += Hex(My.User.CurrentPrincipal.Identity.Name.GetHashCode)
         LizKennung += Hex(My.User.IsAuthenticated.GetHashCode)
 
-        LizKennung += Hex(Environ("SYSTEMROOT").GetHashCode)
-        LizKennung += Hex(Environ("NUMBER_OF_PROCESSORS").GetHashCode)
-        LizKennung += Hex(Environ("PROCESSOR_ARCHITECTURE").GetHashCode)
+        LizKennung += Hex((Environ("SYSTEMROOT") & "").GetHashCode)
+        LizKennung += Hex((Environ("NUMBER_OF_PROCESSORS") & "").GetHashCode)
+        LizKennung += Hex((Environ("PROCESSOR_ARCHITECTURE") & "").GetHashCode)
 
         LizKennung += Hex(LizKennung.GetHashCode)
 

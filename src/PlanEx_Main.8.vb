@@ -1,11 +1,11 @@
 Option Strict Off
 Option Explicit On
 
-Partial Public Module PlanEx_Main
+Partial Public Class PlanEx_Main
 
 #Region "Sub P50_SaveFileDialog1"
 
-    Public Sub P50_SaveFileDialog1(ByRef MyForm As Form1_EditMain)
+    Public Shared Sub P50_SaveFileDialog1(ByRef MyForm As Form1_EditMain)
         '######################################################################
         '
         '   Leitet den AnlagenName aus dem gewaehlten Dateipfad ab.
@@ -78,7 +78,7 @@ AnlagenNameGefunden:
 
 #Region "Sub P51_AnlagenDateiSchreiben"
 
-    Public Sub P51_AnlagenDateiSchreiben(ByRef Form1 As Form1_EditMain)
+    Public Shared Sub P51_AnlagenDateiSchreiben(ByRef Form1 As Form1_EditMain)
 
         Dim a, b, c As Byte
         Dim y, z As Short
@@ -166,4 +166,4 @@ AnlagenNameGefunden:
 
 #End Region
 
-End Module
+End Class

@@ -10,6 +10,16 @@ Partial Public Class PlanEx_Main
     ''' keeps its old values until each field is overwritten.
     ''' </summary>
     Public Shared KzWunschForm As Byte          'Formularnummer aus anderen Modulen starten
+    Public Shared KzEditForm As Boolean         'Kennzeichen Editformular aktiv
+    Public Shared KzDienstForm As Boolean       'Kennzeichen Dienstplanformular aktiv
+    Public Shared KzExportForm As Boolean       'Kennzeichen Exportformular aktiv
+    Public Shared KzAutoForm As Boolean         'Kennzeichen Automatikformular aktiv
+    Public Shared KzGeneralStop As Boolean      'Programmlauf abbrechen
+    Public Shared KzGruDaAend As Boolean        'Grunddaten der Anlage geändert
+    Public Shared KzSignalStopp As Boolean      'Signal-Stopp (Parameter SigStopp)
+    Public Shared Pgm_Version As String         'Programmversion (Zeichen 4-6 Programm, 13-15 Versionsnummer)
+    Public Shared Anlage_Version As String      'Versionssatz der Anlage: 1-26 Pgm, 28 Phase, 31 Datum, 42 Zeit, 51/54/57/60 Zähler
+    Public Shared CIDTX As String               'verschlüsselter Aktivierungstext
     ''' <summary>
     ''' Under Option Strict On an Integer result must be narrowed with CByte before it is stored.
     ''' CByte throws OverflowException outside 0 to 255, so a step computed as 255 + 1 fails instead
@@ -313,6 +323,30 @@ Partial Public Class PlanEx_Main
     Public Shared AnzSX_Aktuell As Byte                 '0-Tab Bild, 1- Tab Signal, 2- Tab Symbol, 3-Gleisbild
     Public Shared AnzSY_Aktuell As Byte                 '0-Tab Bild, 1- Tab Signal, 2- Tab Symbol, 3-Gleisbild
     Public Shared Tak_Index As Short                    'Index fr die Sound-Takte einer Anlage
+    Public Shared Tak_Dimension As Short                'obere Grenze aller Tak_-Tabellen
+    Public Shared Tak_ZielTyp() As Char
+    Public Shared Tak_Typ() As Char
+    Public Shared Tak_ZielNr() As Short
+    Public Shared Tak_ZielAdresse() As Short
+    Public Shared Tak_EEPKontaktZiel() As Integer
+    Public Shared Tak_EEPKeyId() As Short
+    Public Shared Tak_KontaktAdresseTyp() As Char
+    Public Shared Tak_KontaktAdresse() As Short
+    Public Shared Tak_AdrInGleis() As Single
+    Public Shared Tak_Richtung() As Byte
+    Public Shared Tak_Funktion() As Char
+    Public Shared Tak_AnfangOderEnde() As Char
+    Public Shared Tak_Verzoegerung() As Short
+    Public Shared Tak_Umkehr() As Boolean
+    Public Shared Tak_Filter() As String
+    Public Shared Tak_Route() As String
+    Public Shared Tak_Signal() As String
+    Public Shared Tak_SigHalt() As Byte
+    Public Shared Tak_SigFahrt() As Byte
+    Public Shared Tak_BedSchaltNr() As Short
+    Public Shared Tak_BedValue() As Byte
+    Public Shared ZugTab() As String                    'Zugnamen der EEP-Anlage
+    Public Shared ZugDim As Short                       'obere Grenze ZugTab
     Public Shared ZugInd As Short                       'Wechselgespeichert Zug Index Anlage, Block
     ' INFOS
     Public Shared Ges_Laenge_Gerade As Double           '- = Summe der geraden Gleise- und Abzweigslnge f
@@ -366,6 +400,16 @@ Partial Public Class PlanEx_Main
     Public Shared Kno_LoeQD_PosX() As Byte                       'X-Koordinate Lschquadrat B + D unten
     Public Shared Kno_LoeQD_PosY() As Byte                       'y-Koordinate Lschquadrat C + D rechts
     Public Shared Kno_KzFrei() As Boolean                        'Kennzeichen ob Zieleintrag aktuell ist frei= True
+    Public Shared Kno_Sarea() As String                          'KnotenDef: Schlüssel (6 Zeichen)
+    Public Shared Kno_Q() As String                              'KnotenDef: Quelle (3 Zeichen)
+    Public Shared Kno_Z() As String                              'KnotenDef: Ziel
+    Public Shared Kno_GART() As String                           'KnotenDef: Gleisart (4 Zeichen)
+    Public Shared Kno_SymAQ() As String                          'KnotenDef: Symbol/Ausrichtung (4 Zeichen)
+    Public Shared Kno_QAFu(), Kno_QBFu(), Kno_QCFu(), Kno_QDFu() As Char
+    Public Shared Kno_QALs(), Kno_QBLs(), Kno_QCLs(), Kno_QDLs() As Char
+    Public Shared KnotenAnzGes As Short
+    Public Shared Pas_Ind As Short
+    Public Shared Pas_Dim As Short
 
     ''=== Tabelle mit allen Weichen Eintrgen
     Public Shared Wei_AnzProWeiche() As Byte                     'Anzahl Weichen (max. = 64)
@@ -430,6 +474,30 @@ Partial Public Class PlanEx_Main
     Public Shared GBS_Name() As String                           'Name der aktuellen Bibliothek
     Public Shared GBS_Typ() As String                            'Filter Typ optionales symbol
     Public Shared GBS_SigNr() As Short                           'Signal-Gleis-Nr. der jeweiligen Start-Zielanzeige
+    Public Shared GBS_DiePlaAnalogie As Boolean                  'GBS: Dienstplan-Analogie
+    Public Shared GBS_GleisID As Short                           'GBS: Gleisstil-Id
+    Public Shared GBS_GleisID_Ausw() As Short                    'GBS: wählbare Gleisstil-Ids (0-4)
+    Public Shared GBS_Hoehe As Short                             'GBS: Höhe in cm
+    Public Shared GBS_SynchronZeit As Byte                       'GBS: Synchronisationszeit
+    Public Shared GBS_WeiStra_Ind, GBS_WeiStra_Dim As Short      'GBS-Weichenstraßen
+    Public Shared GBS_WeiStra_Start(), GBS_WeiStra_Ziel() As Byte
+    Public Shared GBS_WeiStra_Richt() As Char
+    Public Shared GBS_WeiStra_ErstStep() As Short
+    Public Shared GBS_WeiStra_AnmWeich_X(), GBS_WeiStra_AnmWeich_Y() As Short
+    Public Shared GBS_WeiStep_Ind, GBS_WeiStep_Dim As Short      'Schritte der GBS-Weichenstraßen
+    Public Shared GBS_WeiStep_X(), GBS_WeiStep_Y() As Byte
+    Public Shared GBS_WeiStep_N(), GBS_WeiStep_M(), GBS_WeiStep_S() As Boolean
+    Public Shared GBS_WeiStep_V(), GBS_WeiStep_W(), GBS_WeiStep_R() As Char
+    Public Shared AllgWeiAus_Ind As Short                        'allgemeine Weichenstraßen-Ausschlüsse
+    Public Shared AllgWeiAusStart(), AllgWeiAusZiel() As Byte
+    Public Shared WeiGleisNr() As Short                          'Weichengleis-Nummern
+    Public Shared WeiGleisGrust() As Char                        'Grundstellung je Weichengleis
+    Public Shared WeiGleisNrDim As Short
+    Public Shared WeiGruSt_SKM_Dim As Short
+    Public Shared WeichenNr As Short
+    Public Shared DKWLatNr As Short
+    Public Shared SigName_DKW As String
+    Public Shared ZielRef() As Short                             'Steuergleis-Zielnummer je Start/Ziel (0-51)
     Public Shared GBS_KoZiNr() As String                         'Konstruktions-Nr., ob Ziel zwischen i - einmal oder f - fortlaufend unterscheidet
     Public Shared GBS_KeyIdNr() As String                        'Key-Nr. vom Optionssymbol auf der anderen Gleisseite fr Bahn-Nr. oder Zhlwerk-Nr. (momentan auch fr beides verfgbar Key 036 und Key 038)
     Public Shared GBS_Index As Short                             'GBS - Index fr Durchlauf der GBS-Zeilen
