@@ -432,7 +432,7 @@ Partial Public Class Form12_Automatic
         If OpenFileDialog2.ShowDialog() = DialogResult.OK Then
             GlAnl_EEPAnlage = OpenFileDialog2.FileName
             For ABSchleife = 1 To Len(GlAnl_EEPAnlage)
-                If Mid(GlAnl_EEPAnlage, ABSchleife, 8) = "Anlagen\" Then
+                If Mid(GlAnl_EEPAnlage, ABSchleife, 8) = "Anlagen\" Or Mid(GlAnl_EEPAnlage, ABSchleife, 8) = "Anlagen/" Then
                     ' Keeps the text after "Anlagen\" minus its last five characters. With
                     ' "Anlagen\" at position 5 and a trimmed length of 25, 8 characters from
                     ' position 13 are shown. The loop does not stop, so the last occurrence wins.

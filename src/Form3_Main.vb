@@ -552,7 +552,7 @@ Verzweig:
         ' Pfad_PDF must point to an existing reader program. The PDF path is passed to it as the
         ' argument.
         If File.Exists(Pfad_PDF) Then
-            System.Diagnostics.Process.Start(Pfad_PDF, Pfad_PlanEx & "PlanExKuAnGes20.pdf")
+            System.Diagnostics.Process.Start(Pfad_PDF, (Pfad_PlanEx & "PlanExKuAnGes20.pdf").Replace("\"c, IO.Path.DirectorySeparatorChar))
         Else
             P92_TextHandbuchReaderFehlt()
         End If
@@ -560,7 +560,7 @@ Verzweig:
 
     Private Sub HandbuchToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HandbuchToolStripMenuItem.Click
         If File.Exists(Pfad_PDF) Then
-            System.Diagnostics.Process.Start(Pfad_PDF, Pfad_PlanEx & "PlanEx20.pdf")
+            System.Diagnostics.Process.Start(Pfad_PDF, (Pfad_PlanEx & "PlanEx20.pdf").Replace("\"c, IO.Path.DirectorySeparatorChar))
         Else
             P92_TextHandbuchReaderFehlt()
         End If
@@ -568,7 +568,7 @@ Verzweig:
 
     Private Sub TechnicalManualToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TechnicalManualToolStripMenuItem.Click
         If File.Exists(Pfad_PDF) Then
-            System.Diagnostics.Process.Start(Pfad_PDF, Pfad_PlanEx & "PlanExTeMa20.pdf")
+            System.Diagnostics.Process.Start(Pfad_PDF, (Pfad_PlanEx & "PlanExTeMa20.pdf").Replace("\"c, IO.Path.DirectorySeparatorChar))
         Else
             P92_TextHandbuchReaderFehlt()
         End If
@@ -576,7 +576,7 @@ Verzweig:
 
     Private Sub DemoAnlagenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DemoAnlagenToolStripMenuItem.Click
         If File.Exists(Pfad_PDF) Then
-            System.Diagnostics.Process.Start(Pfad_PDF, Pfad_PlanEx & "PlanExDemoAnl20.pdf")
+            System.Diagnostics.Process.Start(Pfad_PDF, (Pfad_PlanEx & "PlanExDemoAnl20.pdf").Replace("\"c, IO.Path.DirectorySeparatorChar))
         Else
             P92_TextHandbuchReaderFehlt()
         End If
@@ -589,7 +589,7 @@ Verzweig:
 
     Private Sub GBSHandbuchToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GBSHandbuchToolStripMenuItem.Click
         If File.Exists(Pfad_PDF) Then
-            System.Diagnostics.Process.Start(Pfad_PDF, Pfad_PlanEx & "PlanEx_GBS.pdf")
+            System.Diagnostics.Process.Start(Pfad_PDF, (Pfad_PlanEx & "PlanEx_GBS.pdf").Replace("\"c, IO.Path.DirectorySeparatorChar))
         Else
             P92_TextHandbuchReaderFehlt()
         End If

@@ -14,7 +14,8 @@ Partial Public Class PlanEx_Main
         '-----------------------------------------------------------------------------
 
         Pgm_Version = "PLX261-V2.6.108"
-        Anlage_Version = Pgm_Version.PadRight(26) & " ME 01.01.2000 00:00:00 00 00 00 00"
+        ' Aufgefüllt ohne Doppel-Leerzeichen: P45 beendet den Wert der Zeile "Version=" am ersten "  "
+        Anlage_Version = Pgm_Version.PadRight(26, "-"c) & " ME 01.01.2000 00:00:00 00 00 00 00"
 
         ' Symbole (Zoomstufe 0-3, Symbol 0-16, Ausrichtung 0-3)
         ReDim GlSym_Grund(3), GlSym_Block(3), GlSym_Temp(4)
@@ -67,6 +68,7 @@ Partial Public Class PlanEx_Main
         ReDim DiPla_KzSoundH(100), DiPla_SoundNameH(100), DiPla_KzSoundF(100), DiPla_SoundNameF(100)
         ReDim DiPla_StreGesch(100), DiPlaLoeschZeilen(100), DiPla_AnzAltZielGleise(100)
         ReDim DiPla_AnzGemAltKnotenKonflikte(100), DiPla_AnzGemAltWeiKonflikte(100), DiPla_AnzGemAltPassZieKonflikte(100)
+        DiPla_DimWeg = 50 : DiPla_DimFilter = 20        'Anfangsgrößen (P60/P79 lassen sie wachsen)
         ReDim DiPla_Weg_X(100, 7, DiPla_DimWeg), DiPla_Weg_Y(100, 7, DiPla_DimWeg), DiPla_Weg_N(100, 7, DiPla_DimWeg)
         ReDim DiPla_Weg_M(100, 7, DiPla_DimWeg), DiPla_Weg_S(100, 7, DiPla_DimWeg), DiPla_Weg_V(100, 7, DiPla_DimWeg)
         ReDim DiPla_Weg_W(100, 7, DiPla_DimWeg), DiPla_Weg_R(100, 7, DiPla_DimWeg), DiPla_Filter(100, DiPla_DimFilter)
@@ -117,11 +119,13 @@ Partial Public Class PlanEx_Main
 
         ' Nummeriert die Knoten im Gleisfeld fortlaufend ab 1: Kno_Q aus KnotenDef1.txt ist
         ' Symbol (2) und Ausrichtung (1), Kno_Z zeigt mit vier Feldern zu je 3 Zeichen, welche
-        ' Knoten das Symbol hat ("---" = kein Knoten).
+        ' Knoten das Symbol hat ("---" = kein Knoten). Ein Knoten liegt auf einer Feldecke
+        ' (NW NO SW SO); die bis zu vier Felder an derselben Ecke erhalten dieselbe Nummer.
         Dim x, y As Byte
         Dim k, i As Short
         Dim KnotenNr As Short = 0
         Dim Schluessel As String
+        Dim EckNr(101, 101) As Short
 
         For y = 0 To 100
             For x = 0 To 100
@@ -132,8 +136,11 @@ Partial Public Class PlanEx_Main
                         If Kno_Q(k) = Schluessel Then
                             For i = 0 To 3
                                 If Mid(Kno_Z(k), 1 + i * 3, 3) <> "---" And Mid(Kno_Z(k), 1 + i * 3, 3) <> "" Then
-                                    KnotenNr = KnotenNr + 1
-                                    Mid(GlAnl_Knoten(x, y), 1 + i * 3, 3) = KnotenNr.ToString("000")
+                                    If EckNr(x + i Mod 2, y + i \ 2) = 0 Then
+                                        KnotenNr = KnotenNr + 1
+                                        EckNr(x + i Mod 2, y + i \ 2) = KnotenNr
+                                    End If
+                                    Mid(GlAnl_Knoten(x, y), 1 + i * 3, 3) = EckNr(x + i Mod 2, y + i \ 2).ToString("000")
                                 End If
                             Next
                             Exit For

@@ -22,8 +22,8 @@ Partial Public Class PlanEx_Main
     ''' Indexes are zoom 0..3, symbol 0..16 and display variant (0 normal, 1 marked, 3 faulty).
     ''' </summary>
     Public Shared GlSym_Bild(,,) As Image                         'Gleissymbol zweidim.
-    Public Shared GlSym_OstWest As Char                           'W/O für Weichensymbol (Ost/West)
-    Public Shared GlSym_LinksRechts As Char                       'L/R für Weichensymbol (Links/Rechts)
+    Public Shared GlSym_OstWest As Char = "W"c                    'W/O für Weichensymbol (Ost/West)
+    Public Shared GlSym_LinksRechts As Char = "L"c                'L/R für Weichensymbol (Links/Rechts)
     Public Shared GlSym_Grund() As Image                          'Grundsymbol
     Public Shared GlSym_AnzGlTyp(,) As Byte                       'Anzahl Gleistyp im Symbol
     Public Shared KoSym_Bild(,) As Image                          'Kopiersymbol zweidim.
