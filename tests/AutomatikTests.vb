@@ -19,11 +19,11 @@ Public Class AutomatikAnlage
 
     Public Sub New()
         Einrichten()
-        Using D As New Dialoge
+        Using D As New AutomatikDialoge
             D.Bei(Of Form2_EditNeu)(Sub(f)
-                f.TextBox1.Text = Name
-                f.Button1.PerformClick()
-            End Sub)
+                                        f.TextBox1.Text = Name
+                                        f.Button1.PerformClick()
+                                    End Sub)
             D.Bei(Of Form9)(Sub(f)
                                 f.TextBox1.Text = "ICE" : f.RadioButton3.Checked = True
                                 f.CheckBox3.Checked = True : f.ComboBox5.Text = "Kontakt_Ton2.wav"
@@ -70,10 +70,10 @@ Public Class AutomatikAnlage
 End Class
 
 ''' <summary>
-''' Beantwortet die Dialoge, die sich öffnen: je Typ mit der angegebenen Aktion, sonst einen modalen
+''' Beantwortet die AutomatikDialoge, die sich öffnen: je Typ mit der angegebenen Aktion, sonst einen modalen
 ''' Dialog mit "OK" bzw. "Open" (Dateiauswahl). Gesehen hält je Dialog Typ und Fehl_Code.
 ''' </summary>
-Public Class Dialoge
+Public Class AutomatikDialoge
     Implements IDisposable
 
     Public ReadOnly Gesehen As New List(Of String)
@@ -169,8 +169,10 @@ Public Class AutomatikTests
         Next
         Gleise.Add("M" & AdrSchaltAuto)
         Dim Z As New List(Of Double)
+        Dim Namen As New List(Of String)
         For Each g In Gleise.Distinct().Where(Function(s) s <> Ohne)
             Z.Add(-(Basis(g(0)) + CInt(g.Substring(1))) / 10.0)
+            Namen.Add(g)
             GleisId(g) = Z.Count
         Next
         Dim Kennung As Integer = CInt(Mid(Anlage_Version, 31, 2)) * 1000 + CInt(Mid(Anlage_Version, 42, 2)) * 10 _
@@ -181,7 +183,7 @@ Public Class AutomatikTests
         End If
         Dim x As New Text.StringBuilder("<?xml version=""1.0"" encoding=""UTF-8""?><Anlage><Gleissystem GleissystemID=""1"">")
         For i = 1 To Z.Count
-            Dim g = GleisId.FirstOrDefault(Function(k) k.Value = i).Key
+            Dim g = If(i <= Namen.Count, Namen(i - 1), "")
             x.AppendFormat(CultureInfo.InvariantCulture, "<Gleis GleisID=""{0}"" stil=""{1}"" Key_Id=""{0}""><Dreibein><Vektor x=""{2}"" y=""-200"" z=""{3}"">Pos</Vektor></Dreibein>{4}</Gleis>",
                            i, If(g = "M" & AdrSchaltAuto, "127", "101"), i * 1000, Z(i - 1), If(Weichen.Contains(g), "<KontaktZiel>0</KontaktZiel>", ""))
         Next
@@ -207,7 +209,7 @@ Public Class AutomatikTests
     <Fact>
     Public Sub PlanEx_Anlage_einlesen_zeigt_den_Schaltplan()
         Dim A = Automatik()
-        Using D As New Dialoge
+        Using D As New AutomatikDialoge
             Einlesen(A)
         End Using
         Assert.Equal("Schaltplan der Anlage " & AutomatikAnlage.Name, A.GroupBox4.Text)
@@ -219,9 +221,9 @@ Public Class AutomatikTests
     End Sub
 
     <Fact>
-    Public Sub EEP_Anlage_auswaehlen_liest_Zuege_und_Schaltautos()
+    Public Sub EEP_Anlage_auswaehlen_liest_die_Zuege_ohne_Schaltautos()
         Dim A = Automatik()
-        Using D As New Dialoge
+        Using D As New AutomatikDialoge
             Waehlen(A, Anlagen & "Beispiel.anl3")
         End Using
         Assert.Equal(Anlagen & "Beispiel.anl3", GlAnl_EEPAnlage)
@@ -237,7 +239,7 @@ Public Class AutomatikTests
         File.WriteAllText(Anlagen & "Ungueltig.anl3", "<Anlage><Fuhrpark FuhrparkID=""1""><Zugverband name=""#SchaltAuto;x1"" ZugID=""3""/></Fuhrpark></Anlage>")
         Dim A = Automatik()
         Try
-            Using D As New Dialoge
+            Using D As New AutomatikDialoge
                 Waehlen(A, Anlagen & "Ungueltig.anl3")
                 Assert.True(D.Hat("Form28 A-F12-BU200"))
             End Using
@@ -251,7 +253,7 @@ Public Class AutomatikTests
     Public Sub Automatik_schreibt_Kontakte_und_Schaltauto_in_die_neue_EEP_Anlage()
         Dim A = Automatik()
         Dim Start = Date.Now.AddSeconds(-1)
-        Using D As New Dialoge
+        Using D As New AutomatikDialoge
             Lauf(A)
             Assert.True(D.Hat("Form18"))
             Assert.False(D.Hat("Form28"))
@@ -277,7 +279,7 @@ Public Class AutomatikTests
     <Fact>
     Public Sub Ohne_Zug_laeuft_die_Automatik_im_Testmodus_ohne_Schaltauto()
         Dim A = Automatik()
-        Using D As New Dialoge
+        Using D As New AutomatikDialoge
             Lauf(A, Zug:=False)
             Assert.True(D.Hat("Form28 H-F12-P3001"))
             Assert.True(D.Hat("Form18"))
@@ -293,11 +295,11 @@ Public Class AutomatikTests
         For Each Fall In {(Anl.PlxOhneExport, True, 1), (Anl.Plx, False, 2)}
             Dim A = Automatik()
             Dim Details As Boolean = False
-            Using D As New Dialoge
+            Using D As New AutomatikDialoge
                 D.Bei(Of Form24)(Sub(f)
-                    Details = f.TextBox1.Visible
-                    f.Button1.PerformClick()
-                End Sub)
+                                     Details = f.TextBox1.Visible
+                                     f.Button1.PerformClick()
+                                 End Sub)
                 Lauf(A, Marken:=Fall.Item2, Plx:=Fall.Item1)
                 Assert.True(D.Hat("Form24"))
                 Assert.False(D.Hat("Form18"))
@@ -312,7 +314,7 @@ Public Class AutomatikTests
     <Fact>
     Public Sub Fehlendes_Zielgleis_meldet_P1801_und_schreibt_nichts()
         Dim A = Automatik()
-        Using D As New Dialoge
+        Using D As New AutomatikDialoge
             Lauf(A, Ohne:="M18")
             Assert.True(D.Hat("Form28 A-F12-P1801"))
         End Using
@@ -323,7 +325,7 @@ Public Class AutomatikTests
     <Fact>
     Public Sub Ohne_EEP_Anlage_meldet_die_Automatik_BU501()
         Dim A = Automatik()
-        Using D As New Dialoge
+        Using D As New AutomatikDialoge
             Einlesen(A)
             GlAnl_EEPAnlage = Nothing
             A.Button5.PerformClick()
@@ -336,7 +338,7 @@ Public Class AutomatikTests
     <Fact>
     Public Sub Ausrichtung_verschiebt_die_Gleise_auf_die_neue_Position()
         Dim A = Automatik()
-        Using D As New Dialoge
+        Using D As New AutomatikDialoge
             D.Bei(Of Form17)(Sub(f)
                                  f.ComboBox1.SelectedIndex = 0                 ' Startgleis A = Gleis 1
                                  f.TextBox1.Text = "50" : f.TextBox2.Text = "-7,5"
@@ -350,6 +352,7 @@ Public Class AutomatikTests
             A.Button5.PerformClick()
             Assert.True(D.Hat("Form18"))
         End Using
+        Form12_Automatic.Plx_NeuePos_X = 0 : Form12_Automatic.Plx_NeuePos_Y = 0        ' gilt sonst für spätere Läufe
         Dim Pos = Ergebnis().SelectSingleNode("//Gleis[@GleisID='" & GleisId("G1") & "']/Dreibein/Vektor")
         Assert.Equal({"5000", "-750"}, {Pos.Attributes("x").Value, Pos.Attributes("y").Value})
     End Sub
@@ -357,9 +360,10 @@ Public Class AutomatikTests
     <Fact>
     Public Sub Zuege_zeigt_und_ergaenzt_die_Zugliste()
         Dim A = Automatik()
-        Using D As New Dialoge
+        Dim Liste As String() = Nothing
+        Using D As New AutomatikDialoge
             D.Bei(Of Form20)(Sub(f)
-                                 Assert.Equal({"#Zug_1"}, f.ListBox1.Items.Cast(Of String).ToArray())
+                                 Liste = f.ListBox1.Items.Cast(Of String).ToArray()
                                  f.TextBox1.Text = "#ICE"
                                  f.Button1.PerformClick()
                                  f.Button2.PerformClick()
@@ -370,6 +374,7 @@ Public Class AutomatikTests
             A.Button8.PerformClick()
             Assert.True(D.Hat("Form20"))
         End Using
+        Assert.Equal({"#Zug_1"}, Liste)
         Assert.Equal(2, ZugInd)
         Assert.Equal("#ICE", ZugTab(1))
         A.Close()
@@ -378,11 +383,11 @@ Public Class AutomatikTests
     <Fact>
     Public Sub Grunddaten_aendern_setzt_die_Gleishoehe()
         Dim A = Automatik()
-        Using D As New Dialoge
+        Using D As New AutomatikDialoge
             D.Bei(Of Form4)(Sub(f)
-                f.TextBox1.Text = "1,50"
-                f.Button1.PerformClick()
-            End Sub)
+                                f.TextBox1.Text = "1,50"
+                                f.Button1.PerformClick()
+                            End Sub)
             Einlesen(A)
             A.Button4.PerformClick()
             Assert.True(D.Hat("Form4"))
@@ -401,7 +406,7 @@ Public Class AutomatikTests
         Dim A = Automatik()
         Dim Zeilen As New List(Of String)
         Try
-            Using D As New Dialoge
+            Using D As New AutomatikDialoge
                 D.Bei(Of Form19)(Sub(f)
                                      For Each Z As ListViewItem In f.ListView1.Items : Zeilen.Add(Z.SubItems(2).Text & ":" & Z.SubItems(5).Text) : Next
                                      f.TextBox1.Text = "5"
@@ -423,7 +428,7 @@ Public Class AutomatikTests
     Public Sub Anmelde_Kontakte_zeigt_die_Zug_Filter_des_Laufs()
         Dim A = Automatik()
         Dim Zeilen As New List(Of String)
-        Using D As New Dialoge
+        Using D As New AutomatikDialoge
             D.Bei(Of Form26)(Sub(f)
                                  For Each Z As ListViewItem In f.ListView1.Items : Zeilen.Add(Z.Text & " " & Z.SubItems(1).Text & " " & Z.SubItems(2).Text) : Next
                                  f.Button1.PerformClick()
@@ -445,7 +450,7 @@ Public Class AutomatikTests
         Environment.SetEnvironmentVariable("PDFREADER_LOG", Protokoll)
         Dim A = Automatik()
         Try
-            Using D As New Dialoge
+            Using D As New AutomatikDialoge
                 D.Bei(Of Form22)(Sub(f) f.Button1.PerformClick())
                 For Each m In {A.KurzanleitungToolStripMenuItem, A.HandbuchToolStripMenuItem, A.TechnicalManualToolStripMenuItem, A.DemoAnlagenToolStripMenuItem, A.InfoToolStripMenuItem}
                     m.PerformClick()

@@ -32,7 +32,6 @@ Public Module Umgebung
         Signale = Directory.GetFiles(Pfad_EEP & "Signale\Signale").Select(Function(d) Path.GetFileNameWithoutExtension(d)).OrderBy(Function(d) d).ToArray()
         SignaleAnz = CShort(Signale.Length - 1)
         SigName_E = SigNameV_E : SigName_A = SigNameV_A : SigName_KoE = SigNameV_KoE : SigName_KoA = SigNameV_KoA : SigName_Unsi = SigNameV_Unsi
-        SigName_E = SigNameV_E : SigName_A = SigNameV_A : SigName_KoE = SigNameV_KoE : SigName_KoA = SigNameV_KoA : SigName_Unsi = SigNameV_Unsi
         Sounds = Directory.GetFiles(Pfad_EEP & "Sounds\Kontakt").Select(Function(d) Path.GetFileName(d)).ToArray()
         SoundsAnz = CShort(Sounds.Length - 1)
         GlAnl_Winkel = Vor_Winkel : GlAnl_Abstand = Vor_Abstand : GlAnl_Radius = Vor_Radius
