@@ -748,19 +748,19 @@ Marke_9997:
 
     Private Sub DarkTrainToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DarkTrainToolStripMenuItem.Click
 
-        Process.Start(Pfad_DarkTr)
+        AdresseOeffnen(Pfad_DarkTr)
 
     End Sub
 
     Private Sub EEPShopToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EEPShopToolStripMenuItem.Click
 
-        Process.Start(Pfad_Shop)
+        AdresseOeffnen(Pfad_Shop)
 
     End Sub
 
     Private Sub LorvivansHomePageToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LorvivansHomePageToolStripMenuItem.Click
 
-        Process.Start(Pfad_FM)
+        AdresseOeffnen(Pfad_FM)
 
     End Sub
 

@@ -506,7 +506,7 @@ Partial Public Class Form1_EditMain
              ByVal e As System.EventArgs) Handles DarkTrainToolStripMenuItem.Click
 
         ' There is no existence check here; if the target cannot be opened, Process.Start throws.
-        System.Diagnostics.Process.Start(Pfad_DarkTr)
+        AdresseOeffnen(Pfad_DarkTr)
 
     End Sub
 
@@ -516,7 +516,7 @@ Partial Public Class Form1_EditMain
     Private Sub EEPShopToolStripMenuItem_Click(ByVal sender As System.Object, _
         ByVal e As System.EventArgs) Handles EEPShopToolStripMenuItem.Click
 
-        System.Diagnostics.Process.Start(Pfad_Shop)
+        AdresseOeffnen(Pfad_Shop)
 
     End Sub
 
@@ -526,7 +526,7 @@ Partial Public Class Form1_EditMain
     Private Sub LorvivansHomePageToolStripMenuItem_Click(ByVal sender As System.Object, _
     ByVal e As System.EventArgs) Handles LorvivansHomePageToolStripMenuItem.Click
 
-        System.Diagnostics.Process.Start(Pfad_FM)
+        AdresseOeffnen(Pfad_FM)
 
     End Sub
 

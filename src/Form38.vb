@@ -262,8 +262,8 @@ Partial Public Class Form38
         P01_AntragErstellen(MailTxt)
         TextBox5.Text = MailTxt
         ' "#" trennt die Teile des Antragstexts und muss in der mailto-Adresse maskiert werden.
-        System.Diagnostics.Process.Start("mailto:?subject=" & Uri.EscapeDataString("Antrag auf Freischaltung") & _
-                                         "&body=" & Uri.EscapeDataString(MailTxt))
+        AdresseOeffnen("mailto:?subject=" & Uri.EscapeDataString("Antrag auf Freischaltung") & _
+                       "&body=" & Uri.EscapeDataString(MailTxt))
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click

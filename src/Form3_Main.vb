@@ -125,7 +125,6 @@ Partial Public Class Form3_Main
             Me.Refresh()
             KzFehler = True
         Else
-            KzFc = True
             ' Startup stops here when the culture uses "." as decimal separator, so the program
             ' only proceeds under a comma culture.
             If DezTrenn = "." Then
@@ -596,15 +595,15 @@ Verzweig:
     End Sub
 
     Private Sub DarkTrainToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DarkTrainToolStripMenuItem.Click
-        System.Diagnostics.Process.Start(Pfad_DarkTr)
+        AdresseOeffnen(Pfad_DarkTr)
     End Sub
 
     Private Sub EEPShopToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EEPShopToolStripMenuItem.Click
-        System.Diagnostics.Process.Start(Pfad_Shop)
+        AdresseOeffnen(Pfad_Shop)
     End Sub
 
     Private Sub LorvivansHomePageToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LorvivansHomePageToolStripMenuItem.Click
-        System.Diagnostics.Process.Start(Pfad_FM)
+        AdresseOeffnen(Pfad_FM)
     End Sub
 
     Private Sub NeueFreischaltungToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NeueFreischaltungToolStripMenuItem.Click

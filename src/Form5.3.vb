@@ -244,6 +244,14 @@ Partial Public Class Form5
         ZoomStufeNeu = 0
     End Sub
 
+    Private Sub CheckBox2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox2.CheckedChanged
+        If CheckBox2.Checked = True Then
+            Vor_Oberleitg = True
+        Else
+            Vor_Oberleitg = False
+        End If
+    End Sub
+
     Private Sub CheckBox3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox3.CheckedChanged
         If CheckBox3.Checked Then
             ' Written to the shared setting at once, not on confirmation. Closing with Button2
@@ -411,6 +419,8 @@ Partial Public Class Form5
         TextBox16.Text = Vor_SignalFreigVerz.ToString("00")
         'CheckBox2: Vorgabe: Oberleitung/Stromschiene(Ja/Nein)
         CheckBox2.Checked = Vor_Oberleitg
+        'EigColor: bisherige eigene Farbe, bis im Farbdialog eine andere gewählt wird
+        EigColor = PlanEx_Main.EigColor
         'CheckBox3: Passiv-Weichen automatisch schalten (Ja/Nein)
         CheckBox3.Checked = KzPassWeichenSchalten
         'CheckBox4: Standard Streckenmerkmale beim Start einfügen (Ja/Nein)

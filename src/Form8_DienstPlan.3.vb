@@ -320,13 +320,13 @@ Partial Public Class Form8_DienstPlan
     End Sub
     Private Sub DarkTrainToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DarkTrainToolStripMenuItem.Click
         ' The target is opened by the shell's default handler, with no existence check.
-        System.Diagnostics.Process.Start(Pfad_DarkTr)
+        AdresseOeffnen(Pfad_DarkTr)
     End Sub
     Private Sub EEPShopToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EEPShopToolStripMenuItem.Click
-        System.Diagnostics.Process.Start(Pfad_Shop)
+        AdresseOeffnen(Pfad_Shop)
     End Sub
     Private Sub LorvivansHomePageToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LorvivansHomePageToolStripMenuItem.Click
-        System.Diagnostics.Process.Start(Pfad_FM)
+        AdresseOeffnen(Pfad_FM)
     End Sub
 #End Region
 

@@ -168,6 +168,7 @@ Partial Public Class Form8_DienstPlan
             DiPla_ZielGleisPlus(Ind) = DiPla_ZielGleisPlus(Ind + 1)
             DiPla_ZweitWeg(Ind) = DiPla_ZweitWeg(Ind + 1)           '15.6.11
             DiPla_Verzoegerung(Ind) = DiPla_Verzoegerung(Ind + 1)
+            DiPla_WendeVerz(Ind) = DiPla_WendeVerz(Ind + 1)
             DiPla_Prioritaet(Ind) = DiPla_Prioritaet(Ind + 1)
             DiPla_RichtUmkehr(Ind) = DiPla_RichtUmkehr(Ind + 1)
 

@@ -632,7 +632,9 @@ Partial Public Class Form9
             Next
             CbHalt.Enabled = True
             CbFahrt.Enabled = True
-            ' Noch nicht gesetzte Stellung (0): erster bzw. zweiter Funktionsname
+            ' Noch nicht gesetzte Stellung (0): Halt = 2, Fahrt = 1, wo das Signal diese Funktionen hat
+            If StHalt = 0 Then StHalt = 2
+            If StFahrt = 0 Then StFahrt = 1
             If NrHalt.IndexOf(StHalt) >= 0 Then
                 CbHalt.SelectedIndex = NrHalt.IndexOf(StHalt)
             ElseIf CbHalt.Items.Count > 0 Then
@@ -640,8 +642,6 @@ Partial Public Class Form9
             End If
             If NrFahrt.IndexOf(StFahrt) >= 0 Then
                 CbFahrt.SelectedIndex = NrFahrt.IndexOf(StFahrt)
-            ElseIf CbFahrt.Items.Count > 1 Then
-                CbFahrt.SelectedIndex = 1
             ElseIf CbFahrt.Items.Count > 0 Then
                 CbFahrt.SelectedIndex = 0
             End If

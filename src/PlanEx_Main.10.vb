@@ -457,7 +457,7 @@ Partial Public Class PlanEx_Main
                             Else : DiPla_RoutenFilter(gki) = False
                             End If
                         Case "WendeV"
-                            DiPla_WendeVerz(gki) = CShort(Mid(P53_ParamWert, 24, 4))
+                            DiPla_WendeVerz(gki) = CShort(Mid(P53_ParamWert, 21, 4))
                         Case "Verzoe"
                             DiPla_Verzoegerung(gki) = CShort(Mid(P53_ParamWert, 24, 4))
                         Case "StrKmh"
@@ -598,8 +598,8 @@ Partial Public Class PlanEx_Main
                             DiPla_SigStFoZiHalt(gki) = CByte(Mid(P53_ParamWert, 21, 1))
                         Case "SFoZiF"
                             DiPla_SigStFoZiFahrt(gki) = CByte(Mid(P53_ParamWert, 22, 1))
-                        Case "SigFokmh"
-                            DiPla_SigFokmh(gki) = CShort(Mid(P53_ParamWert, 22, 3))
+                        Case "SigFok"
+                            DiPla_SigFokmh(gki) = CShort(Mid(P53_ParamWert, 20, 3))
                         Case "SoundH"
                             ' The name runs from column 18 to the end of the trimmed line.
                             DiPla_SoundNameH(gki) = Mid(P53_ParamWert, 18, Len(Trim(P53_ParamWert)) - 17)

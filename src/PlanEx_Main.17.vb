@@ -47,6 +47,7 @@ Partial Public Class PlanEx_Main
         Next x
         DiPla_RichtUmkehr(xz) = DiPla_RichtUmkehr(xq)
         DiPla_Verzoegerung(xz) = DiPla_Verzoegerung(xq)
+        DiPla_WendeVerz(xz) = DiPla_WendeVerz(xq)
         DiPla_Prioritaet(xz) = DiPla_Prioritaet(xq)
         DiPla_StandFilter(xz) = DiPla_StandFilter(xq)
         DiPla_RoutenFilter(xz) = DiPla_RoutenFilter(xq)

@@ -164,6 +164,18 @@ Partial Public Class PlanEx_Main
         End Using
     End Function
 
+    ''' <summary>
+    ''' Opens a web or mail address. Under Mono, Process.Start of an address finds no handler and
+    ''' throws, so off Windows the address goes to the desktop's opener xdg-open.
+    ''' </summary>
+    Public Shared Sub AdresseOeffnen(ByVal Adresse As String)
+        If Environment.OSVersion.Platform = PlatformID.Win32NT Then
+            Process.Start(Adresse)
+        Else
+            Process.Start(New ProcessStartInfo("xdg-open", """" & Adresse & """") With {.UseShellExecute = False})
+        End If
+    End Sub
+
 #End Region
 
 End Class

@@ -37,3 +37,17 @@ class SetReg {
 CS
 mcs -nologo -out:"$tmp/setreg.exe" "$tmp/setreg.cs"
 mono "$tmp/setreg.exe" "$res" "$reader"
+
+# The printer is a device: Debian's CUPS with the cups-pdf printer stands in for it (packages
+# cups-daemon, cups-client, printer-driver-cups-pdf). Starts cupsd when none runs and makes the
+# cups-pdf printer "PDF" the default; what the program prints lands as a PDF in ~/PDF.
+if command -v cupsd >/dev/null && command -v lpadmin >/dev/null; then
+  running() { [ "$(lpstat -r 2>/dev/null)" = "scheduler is running" ]; }
+  if ! running; then
+    cupsd
+    for i in $(seq 30); do running && break; sleep 1; done
+  fi
+  lpadmin -p PDF -E -v cups-pdf:/ -P /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd
+  lpadmin -d PDF
+  lpstat -d
+fi

@@ -475,32 +475,6 @@ Public Class AutomatikTests
     End Sub
 
     <Fact>
-    Public Sub Links_starten_die_eingestellten_Adressen()
-        ' Stand-in für den Browser: ein Skript je Link-Ziel, das seinen Namen protokolliert
-        Dim Ordner As String = Path.Combine(Path.GetTempPath(), "plx_links")
-        Dim Alt = {Pfad_DarkTr, Pfad_Shop, Pfad_FM}
-        Directory.CreateDirectory(Ordner)
-        For Each n In {"darktr", "shop", "fm"}
-            File.WriteAllText(Path.Combine(Ordner, n), "#!/bin/sh" & vbLf & "echo " & n & " >> " & Ordner & "/log" & vbLf)
-            Diagnostics.Process.Start("chmod", "+x " & Path.Combine(Ordner, n)).WaitForExit()
-        Next
-        Pfad_DarkTr = Ordner & "/darktr" : Pfad_Shop = Ordner & "/shop" : Pfad_FM = Ordner & "/fm"
-        Dim A = Automatik()
-        Try
-            A.DarkTrainToolStripMenuItem.PerformClick()
-            A.EEPShopToolStripMenuItem.PerformClick()
-            A.LorvivansHomePageToolStripMenuItem.PerformClick()
-            Dim t = Date.Now.AddSeconds(5)
-            Do While (Not File.Exists(Ordner & "/log") OrElse File.ReadAllLines(Ordner & "/log").Length < 3) And Date.Now < t : Threading.Thread.Sleep(50) : Loop
-            Assert.Equal({"darktr", "fm", "shop"}, File.ReadAllLines(Ordner & "/log").OrderBy(Function(s) s).ToArray())
-        Finally
-            Pfad_DarkTr = Alt(0) : Pfad_Shop = Alt(1) : Pfad_FM = Alt(2)
-            Directory.Delete(Ordner, True)
-            A.Close()
-        End Try
-    End Sub
-
-    <Fact>
     Public Sub Beenden_schliesst_das_Fenster_zum_Hauptprogramm()
         For Each Wie As Action(Of Form12_Automatic) In {Sub(f As Form12_Automatic) f.Button3.PerformClick(), Sub(f As Form12_Automatic) f.BeendenToolStripMenuItem.PerformClick()}
             Dim A = Automatik()

@@ -222,6 +222,7 @@ Public Class DienstplanTests
         Dim Di = LeiterMitPlan("TcSpeichern")
         Try
             Dim WegB = Weg(1)
+            DiPla_WendeVerz(0) = 15 : DiPla_SigFokmh(0) = 60
             Assert.Empty(Melden(Sub() Di.PlanExAnlageSpeichernToolStripMenuItem.PerformClick(), "OK").Where(Function(c) Not c.StartsWith("H-C01-P66")))
             Dim Text = File.ReadAllText(Pfad_PlanEx & "Anlagen_20\TcSpeichern.plx")
             Assert.Contains("DienstPlanNextIndex=002", Text)
@@ -239,6 +240,7 @@ Public Class DienstplanTests
             Assert.Equal({2, 3}, {CInt(DiPla_ZielGleise(0, 0)), CInt(DiPla_ZielGleise(1, 0))})
             Assert.Equal(WegB, Weg(1))
             Assert.Equal("10,5", Weg(1)(7))
+            Assert.Equal({15, 60}, {CInt(DiPla_WendeVerz(0)), CInt(DiPla_SigFokmh(0))})
         Finally
             Schliessen(Di, "TcSpeichern")
         End Try
@@ -500,6 +502,7 @@ Public Class DienstplanTests
                                 f.Button1.PerformClick()
                             End Sub)
             Assert.True(Folge)
+            Assert.Equal({2, 1, 2, 1}, {CInt(DiPla_SigStHalt(0)), CInt(DiPla_SigStFahrt(0)), CInt(DiPla_SigStFoZiHalt(0)), CInt(DiPla_SigStFoZiFahrt(0))})
             Assert.Equal(1, CInt(DiPla_Index))
         Finally
             Schliessen(Di, "TcFolge")
@@ -548,6 +551,7 @@ Public Class DienstplanTests
         Dim Di = LeiterMitPlan("TcVerschieben")
         Try
             Dim WegB = Weg(1)
+            DiPla_WendeVerz(1) = 9
             Antworte("FormMoveDiePlaZeile", Sub(f)
                                                 Dim m = CType(f, FormMoveDiePlaZeile)
                                                 m.ListView1.Items(1).Selected = True
@@ -563,6 +567,7 @@ Public Class DienstplanTests
             Assert.Equal({1, 0}, {CInt(DiPla_StartGleis(0)), CInt(DiPla_StartGleis(1))})
             Assert.Equal(3, CInt(DiPla_ZielGleise(0, 0)))
             Assert.Equal(WegB, Weg(0))
+            Assert.Equal({9, 0}, {CInt(DiPla_WendeVerz(0)), CInt(DiPla_WendeVerz(1))})
             Assert.True(KzVeraendert)
         Finally
             Schliessen(Di, "TcVerschieben")
@@ -575,11 +580,13 @@ Public Class DienstplanTests
         Try
             Zeile(Di, 2, 5, 11, 3)
             Assert.Equal(3, CInt(DiPla_Index))
+            DiPla_WendeVerz(0) = 7 : DiPla_WendeVerz(2) = 3
             Di.ListView1.Items(0).Focused = True
             Di.ListView1.Items(0).Selected = True
             Melden(Sub() Di.Button8.PerformClick(), "Ja", "OK")
             Assert.Equal(2, CInt(DiPla_Index))
             Assert.Equal({1, 1}, {CInt(DiPla_StartGleis(0)), CInt(DiPla_StartGleis(1))})
+            Assert.Equal({0, 3}, {CInt(DiPla_WendeVerz(0)), CInt(DiPla_WendeVerz(1))})
             Assert.Equal(2, Di.ListView1.Items.Count)
 
             Assert.True(Di.KeyPreview)
@@ -590,6 +597,29 @@ Public Class DienstplanTests
             Assert.Equal(3, CInt(DiPla_ZielGleise(0, 0)))
         Finally
             Schliessen(Di, "TcLoeschen")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Gleisaenderung_auf_einem_Weg_nimmt_die_Zeile_beim_Speichern_heraus()
+        Dim Di = LeiterMitPlan("TcKonflikt")
+        DiPla_WendeVerz(1) = 7
+        Dim Ed As New Form1_EditMain
+        Ed.Show()
+        Try
+            Dim Codes = Melden(Sub()
+                                   Zelle(Ed.PictureBox8, 3, 3)                      ' Gleis auf dem Weg A-C markieren ...
+                                   Ed.Button16.PerformClick()                       ' ... löschen ...
+                                   Feld(Of Button)(Ed, "_Button1").PerformClick()
+                                   Zelle(Ed.PictureBox8, 3, 3)                      ' ... und neu setzen
+                                   Klick(Ed.PictureBox3)                            ' speichern
+                               End Sub, "OK")
+            Assert.Contains("M-C01-P8301", Codes)
+            Assert.Equal(1, CInt(DiPla_Index))
+            Assert.Equal({1, 7}, {CInt(DiPla_StartGleis(0)), CInt(DiPla_WendeVerz(0))})
+        Finally
+            Ed.Dispose()
+            Schliessen(Di, "TcKonflikt")
         End Try
     End Sub
 

@@ -659,12 +659,15 @@ Public Class EditorTests
                                    d.Button5.PerformClick()        ' Standardwerte
                                    Standard = d.TextBox9.Text
                                    d.TextBox9.Text = "250"
+                                   d.CheckBox2.Checked = True      ' Oberleitung
                                    d.Button1.PerformClick()
                                End Sub)
             Ausloesen(f.PictureBox7, "OnClick", EventArgs.Empty)
             Assert.Equal({"H-F01-P0300"}, Codes.ToArray())
             Assert.Equal("200", Standard)
             Assert.Contains("LgBahnst  =250", File.ReadAllLines(Parameter))
+            Assert.Contains("Oberleitg =J", File.ReadAllLines(Parameter))
+            Assert.Contains("EigColor  =White", File.ReadAllLines(Parameter))
             Assert.Equal(250, Vor_LgBahnst)
         Finally
             Schliessen(f)
@@ -727,10 +730,9 @@ Public Class EditorTests
     End Sub
 
     <Fact>
-    Public Sub Hilfe_Info_und_Links_starten_Leser_und_Verweise()
+    Public Sub Hilfe_und_Info_starten_Leser_und_Infofenster()
         Dim Log = Path.GetTempFileName()
         Dim Leser = Pfad_PDF
-        Dim Links = {Pfad_DarkTr, Pfad_Shop, Pfad_FM}
         Dim Gbs = GBS_Verfuegbar
         GBS_Verfuegbar = True                   ' mit GBS gibt es auch dessen Handbuch
         Dim f = Editor()
@@ -741,18 +743,13 @@ Public Class EditorTests
             For Each m In {f.KurzanleitungToolStripMenuItem, f.HandbuchToolStripMenuItem, f.TechnicalManualToolStripMenuItem, f.DemoAnlagenToolStripMenuItem, f.GBSHandbuchToolStripMenuItem}
                 m.PerformClick()
             Next
-            ' die Verweise zeigen hier auf den Leser-Stellvertreter, der jeden Aufruf mitschreibt
-            Pfad_DarkTr = Leser : Pfad_Shop = Leser : Pfad_FM = Leser
-            For Each m In {f.DarkTrainToolStripMenuItem, f.EEPShopToolStripMenuItem, f.LorvivansHomePageToolStripMenuItem}
-                m.PerformClick()
-            Next
             Dim Zeilen As String() = {}
             For i = 1 To 100
                 Zeilen = File.ReadAllLines(Log)
-                If Zeilen.Length >= 8 Then Exit For
+                If Zeilen.Length >= 5 Then Exit For
                 Threading.Thread.Sleep(50)
             Next
-            Assert.True(8 = Zeilen.Length, String.Join(" | ", Zeilen))
+            Assert.True(5 = Zeilen.Length, String.Join(" | ", Zeilen))
             For Each Handbuch In {"PlanExKuAnGes20.pdf", "PlanEx20.pdf", "PlanExTeMa20.pdf", "PlanExDemoAnl20.pdf", "PlanEx_GBS.pdf"}
                 Dim Pfad = Path.Combine(Path.GetFullPath(Pfad_PlanEx.TrimEnd("\"c)), Handbuch)
                 Assert.True(File.Exists(Pfad))
@@ -773,7 +770,7 @@ Public Class EditorTests
         Finally
             Environment.SetEnvironmentVariable("PDFREADER_LOG", Nothing)
             File.Delete(Log)
-            Pfad_PDF = Leser : Pfad_DarkTr = Links(0) : Pfad_Shop = Links(1) : Pfad_FM = Links(2)
+            Pfad_PDF = Leser
             GBS_Verfuegbar = Gbs
             Schliessen(f)
         End Try

@@ -330,23 +330,24 @@ Public Class HauptfensterTests
     End Sub
 
     <Fact>
-    Public Sub Weblinks_starten_die_eingestellten_Adressen()
+    Public Sub Weblinks_geben_die_eingestellten_Adressen_an_den_Oeffner()
         Dim Alt = {Pfad_DarkTr, Pfad_Shop, Pfad_FM}
         Dim Ordner = Path.Combine(Path.GetTempPath(), "plx261_links")
         Dim Log = Path.Combine(Ordner, "links.log")
+        Dim Browser = Path.Combine(Ordner, "browser.sh")
         Directory.CreateDirectory(Ordner)
         File.Delete(Log)
-        For Each n In {"DarkTrain", "Shop", "FM"}
-            File.WriteAllText(Path.Combine(Ordner, n), "#!/bin/sh" & vbLf & "echo " & n & " >> " & Log & vbLf)
-            Process.Start("chmod", "+x " & Path.Combine(Ordner, n)).WaitForExit()
-        Next
-        Pfad_DarkTr = Path.Combine(Ordner, "DarkTrain") : Pfad_Shop = Path.Combine(Ordner, "Shop") : Pfad_FM = Path.Combine(Ordner, "FM")
+        File.WriteAllText(Browser, "#!/bin/sh" & vbLf & "echo ""$1"" >> " & Log & vbLf)
+        Process.Start("chmod", "+x " & Browser).WaitForExit()
+        Environment.SetEnvironmentVariable("BROWSER", Browser)
+        Pfad_DarkTr = "http://localhost/dt?a=1&b=2" : Pfad_Shop = "http://localhost/shop" : Pfad_FM = "http://localhost/fm"
         Try
             Hauptform.DarkTrainToolStripMenuItem.PerformClick()
             Hauptform.EEPShopToolStripMenuItem.PerformClick()
             Hauptform.LorvivansHomePageToolStripMenuItem.PerformClick()
-            Assert.Equal({"DarkTrain", "FM", "Shop"}, Zeilen(Log, 3).OrderBy(Function(z) z).ToArray())
+            Assert.Equal({"http://localhost/dt?a=1&b=2", "http://localhost/fm", "http://localhost/shop"}, Zeilen(Log, 3).OrderBy(Function(z) z).ToArray())
         Finally
+            Environment.SetEnvironmentVariable("BROWSER", Nothing)
             Pfad_DarkTr = Alt(0) : Pfad_Shop = Alt(1) : Pfad_FM = Alt(2)
         End Try
     End Sub
