@@ -690,7 +690,7 @@ Marke_9997:
         ' Only the reader program is checked for existence. The manual path is passed to it as its
         ' argument.
         If File.Exists(Pfad_PDF) Then
-            Process.Start(Pfad_PDF, (Pfad_PlanEx & "PlanExKuAnGes20.pdf").Replace("\"c, IO.Path.DirectorySeparatorChar))
+            Process.Start(Pfad_PDF, SystemPfad(Pfad_PlanEx & "PlanExKuAnGes20.pdf"))
         Else
             P92_TextHandbuchReaderFehlt()
         End If
@@ -700,7 +700,7 @@ Marke_9997:
     Private Sub HandbuchToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles HandbuchToolStripMenuItem.Click
 
         If File.Exists(Pfad_PDF) Then
-            Process.Start(Pfad_PDF, (Pfad_PlanEx & "PlanEx20.pdf").Replace("\"c, IO.Path.DirectorySeparatorChar))
+            Process.Start(Pfad_PDF, SystemPfad(Pfad_PlanEx & "PlanEx20.pdf"))
         Else
             P92_TextHandbuchReaderFehlt()
         End If
@@ -710,7 +710,7 @@ Marke_9997:
     Private Sub TechnicalManualToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TechnicalManualToolStripMenuItem.Click
 
         If File.Exists(Pfad_PDF) Then
-            Process.Start(Pfad_PDF, (Pfad_PlanEx & "PlanExTeMa20.pdf").Replace("\"c, IO.Path.DirectorySeparatorChar))
+            Process.Start(Pfad_PDF, SystemPfad(Pfad_PlanEx & "PlanExTeMa20.pdf"))
         Else
             P92_TextHandbuchReaderFehlt()
         End If
@@ -720,7 +720,7 @@ Marke_9997:
     Private Sub DemoAnlagenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DemoAnlagenToolStripMenuItem.Click
 
         If File.Exists(Pfad_PDF) Then
-            Process.Start(Pfad_PDF, (Pfad_PlanEx & "PlanExDemoAnl20.pdf").Replace("\"c, IO.Path.DirectorySeparatorChar))
+            Process.Start(Pfad_PDF, SystemPfad(Pfad_PlanEx & "PlanExDemoAnl20.pdf"))
         Else
             P92_TextHandbuchReaderFehlt()
         End If
@@ -739,7 +739,7 @@ Marke_9997:
     Private Sub GBSHandbuchToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles GBSHandbuchToolStripMenuItem.Click
 
         If File.Exists(Pfad_PDF) Then
-            Process.Start(Pfad_PDF, (Pfad_PlanEx & "PlanEx_GBS.pdf").Replace("\"c, IO.Path.DirectorySeparatorChar))
+            Process.Start(Pfad_PDF, SystemPfad(Pfad_PlanEx & "PlanEx_GBS.pdf"))
         Else
             P92_TextHandbuchReaderFehlt()
         End If

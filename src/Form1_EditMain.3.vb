@@ -426,7 +426,7 @@ Partial Public Class Form1_EditMain
         ' Pfad_PDF is the program that gets started, and only its existence is checked. The
         ' manual's path is handed to it as the argument.
         If File.Exists(Pfad_PDF) = True Then
-            System.Diagnostics.Process.Start(Pfad_PDF, (Pfad_PlanEx + "PlanExKuAnGes20.pdf").Replace("\"c, IO.Path.DirectorySeparatorChar))
+            System.Diagnostics.Process.Start(Pfad_PDF, SystemPfad(Pfad_PlanEx + "PlanExKuAnGes20.pdf"))
         Else
             P92_TextHandbuchReaderFehlt()
         End If
@@ -440,7 +440,7 @@ Partial Public Class Form1_EditMain
                 ByVal e As System.EventArgs) Handles HandbuchToolStripMenuItem.Click
 
         If File.Exists(Pfad_PDF) = True Then
-            System.Diagnostics.Process.Start(Pfad_PDF, (Pfad_PlanEx + "PlanEx20.pdf").Replace("\"c, IO.Path.DirectorySeparatorChar))
+            System.Diagnostics.Process.Start(Pfad_PDF, SystemPfad(Pfad_PlanEx + "PlanEx20.pdf"))
         Else
             P92_TextHandbuchReaderFehlt()
         End If
@@ -454,7 +454,7 @@ Partial Public Class Form1_EditMain
             ByVal e As System.EventArgs) Handles TechnicalManualToolStripMenuItem.Click
 
         If File.Exists(Pfad_PDF) = True Then
-            System.Diagnostics.Process.Start(Pfad_PDF, (Pfad_PlanEx + "PlanExTeMa20.pdf").Replace("\"c, IO.Path.DirectorySeparatorChar))
+            System.Diagnostics.Process.Start(Pfad_PDF, SystemPfad(Pfad_PlanEx + "PlanExTeMa20.pdf"))
         Else
             P92_TextHandbuchReaderFehlt()
         End If
@@ -468,7 +468,7 @@ Partial Public Class Form1_EditMain
         ByVal e As System.EventArgs) Handles DemoAnlagenToolStripMenuItem.Click
 
         If File.Exists(Pfad_PDF) = True Then
-            System.Diagnostics.Process.Start(Pfad_PDF, (Pfad_PlanEx + "PlanExDemoAnl20.pdf").Replace("\"c, IO.Path.DirectorySeparatorChar))
+            System.Diagnostics.Process.Start(Pfad_PDF, SystemPfad(Pfad_PlanEx + "PlanExDemoAnl20.pdf"))
         Else
             P92_TextHandbuchReaderFehlt()
         End If
@@ -481,7 +481,7 @@ Partial Public Class Form1_EditMain
             ByVal e As System.EventArgs) Handles GBSHandbuchToolStripMenuItem.Click
 
         If File.Exists(Pfad_PDF) = True Then
-            System.Diagnostics.Process.Start(Pfad_PDF, (Pfad_PlanEx + "PlanEx_GBS.pdf").Replace("\"c, IO.Path.DirectorySeparatorChar))
+            System.Diagnostics.Process.Start(Pfad_PDF, SystemPfad(Pfad_PlanEx + "PlanEx_GBS.pdf"))
         Else
             P92_TextHandbuchReaderFehlt()
         End If

@@ -551,7 +551,7 @@ Verzweig:
         ' Pfad_PDF must point to an existing reader program. The PDF path is passed to it as the
         ' argument.
         If File.Exists(Pfad_PDF) Then
-            System.Diagnostics.Process.Start(Pfad_PDF, (Pfad_PlanEx & "PlanExKuAnGes20.pdf").Replace("\"c, IO.Path.DirectorySeparatorChar))
+            System.Diagnostics.Process.Start(Pfad_PDF, SystemPfad(Pfad_PlanEx & "PlanExKuAnGes20.pdf"))
         Else
             P92_TextHandbuchReaderFehlt()
         End If
@@ -559,7 +559,7 @@ Verzweig:
 
     Private Sub HandbuchToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HandbuchToolStripMenuItem.Click
         If File.Exists(Pfad_PDF) Then
-            System.Diagnostics.Process.Start(Pfad_PDF, (Pfad_PlanEx & "PlanEx20.pdf").Replace("\"c, IO.Path.DirectorySeparatorChar))
+            System.Diagnostics.Process.Start(Pfad_PDF, SystemPfad(Pfad_PlanEx & "PlanEx20.pdf"))
         Else
             P92_TextHandbuchReaderFehlt()
         End If
@@ -567,7 +567,7 @@ Verzweig:
 
     Private Sub TechnicalManualToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TechnicalManualToolStripMenuItem.Click
         If File.Exists(Pfad_PDF) Then
-            System.Diagnostics.Process.Start(Pfad_PDF, (Pfad_PlanEx & "PlanExTeMa20.pdf").Replace("\"c, IO.Path.DirectorySeparatorChar))
+            System.Diagnostics.Process.Start(Pfad_PDF, SystemPfad(Pfad_PlanEx & "PlanExTeMa20.pdf"))
         Else
             P92_TextHandbuchReaderFehlt()
         End If
@@ -575,7 +575,7 @@ Verzweig:
 
     Private Sub DemoAnlagenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DemoAnlagenToolStripMenuItem.Click
         If File.Exists(Pfad_PDF) Then
-            System.Diagnostics.Process.Start(Pfad_PDF, (Pfad_PlanEx & "PlanExDemoAnl20.pdf").Replace("\"c, IO.Path.DirectorySeparatorChar))
+            System.Diagnostics.Process.Start(Pfad_PDF, SystemPfad(Pfad_PlanEx & "PlanExDemoAnl20.pdf"))
         Else
             P92_TextHandbuchReaderFehlt()
         End If
@@ -588,7 +588,7 @@ Verzweig:
 
     Private Sub GBSHandbuchToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GBSHandbuchToolStripMenuItem.Click
         If File.Exists(Pfad_PDF) Then
-            System.Diagnostics.Process.Start(Pfad_PDF, (Pfad_PlanEx & "PlanEx_GBS.pdf").Replace("\"c, IO.Path.DirectorySeparatorChar))
+            System.Diagnostics.Process.Start(Pfad_PDF, SystemPfad(Pfad_PlanEx & "PlanEx_GBS.pdf"))
         Else
             P92_TextHandbuchReaderFehlt()
         End If

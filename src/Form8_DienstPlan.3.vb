@@ -278,28 +278,28 @@ Partial Public Class Form8_DienstPlan
         ' Only the reader path is checked. The manual file itself is passed as the reader's
         ' argument, built by plain concatenation, so Pfad_PlanEx must end with a path separator.
         If System.IO.File.Exists(Pfad_PDF) = True Then
-            System.Diagnostics.Process.Start(Pfad_PDF, Pfad_PlanEx & "PlanExKuAnGes20.pdf")
+            System.Diagnostics.Process.Start(Pfad_PDF, SystemPfad(Pfad_PlanEx & "PlanExKuAnGes20.pdf"))
         Else
             P92_TextHandbuchReaderFehlt()
         End If
     End Sub
     Private Sub HandbuchToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HandbuchToolStripMenuItem.Click
         If System.IO.File.Exists(Pfad_PDF) = True Then
-            System.Diagnostics.Process.Start(Pfad_PDF, Pfad_PlanEx & "PlanEx20.pdf")
+            System.Diagnostics.Process.Start(Pfad_PDF, SystemPfad(Pfad_PlanEx & "PlanEx20.pdf"))
         Else
             P92_TextHandbuchReaderFehlt()
         End If
     End Sub
     Private Sub TechnicalManualToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TechnicalManualToolStripMenuItem.Click
         If System.IO.File.Exists(Pfad_PDF) = True Then
-            System.Diagnostics.Process.Start(Pfad_PDF, Pfad_PlanEx & "PlanExTeMa20.pdf")
+            System.Diagnostics.Process.Start(Pfad_PDF, SystemPfad(Pfad_PlanEx & "PlanExTeMa20.pdf"))
         Else
             P92_TextHandbuchReaderFehlt()
         End If
     End Sub
     Private Sub DemoAnlagenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DemoAnlagenToolStripMenuItem.Click
         If System.IO.File.Exists(Pfad_PDF) = True Then
-            System.Diagnostics.Process.Start(Pfad_PDF, Pfad_PlanEx & "PlanExDemoAnl20.pdf")
+            System.Diagnostics.Process.Start(Pfad_PDF, SystemPfad(Pfad_PlanEx & "PlanExDemoAnl20.pdf"))
         Else
             P92_TextHandbuchReaderFehlt()
         End If
@@ -313,7 +313,7 @@ Partial Public Class Form8_DienstPlan
     End Sub
     Private Sub GBSHandbuchToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GBSHandbuchToolStripMenuItem.Click
         If System.IO.File.Exists(Pfad_PDF) = True Then
-            System.Diagnostics.Process.Start(Pfad_PDF, Pfad_PlanEx & "PlanEx_GBS.pdf")
+            System.Diagnostics.Process.Start(Pfad_PDF, SystemPfad(Pfad_PlanEx & "PlanEx_GBS.pdf"))
         Else
             P92_TextHandbuchReaderFehlt()
         End If

@@ -153,13 +153,21 @@ Partial Public Class PlanEx_Main
     End Sub
 
     ''' <summary>
-    ''' Image.FromFile hands the path to libgdiplus unmapped under Mono, so the backslashes of the
-    ''' program's paths become the system's separator here (on Windows nothing changes). The image
+    ''' The program's paths use backslashes; a path handed on to another program (a PDF reader)
+    ''' or to libgdiplus is not mapped under Mono, so they become the system's separator here (on
+    ''' Windows nothing changes).
+    ''' </summary>
+    Public Shared Function SystemPfad(ByVal Pfad As String) As String
+        Return Pfad.Replace("\"c, IO.Path.DirectorySeparatorChar)
+    End Function
+
+    ''' <summary>
+    ''' Image.FromFile hands the path to libgdiplus unmapped under Mono (SystemPfad). The image
     ''' is returned as a 32-bit ARGB copy: libgdiplus corrupts its memory when RotateFlip turns a
     ''' 24-bit image, and the copy leaves the file unlocked.
     ''' </summary>
     Public Shared Function BildVonDatei(ByVal Pfad As String) As Image
-        Using Datei As Image = Image.FromFile(Pfad.Replace("\"c, IO.Path.DirectorySeparatorChar))
+        Using Datei As Image = Image.FromFile(SystemPfad(Pfad))
             Return New Bitmap(Datei)
         End Using
     End Function

@@ -865,8 +865,9 @@ Public Class DienstplanTests
                 Application.DoEvents()
             End While
             Dim Text = File.ReadAllText(Log)
-            Assert.Contains("PlanExKuAnGes20.pdf", Text)
-            Assert.Contains("PlanEx20.pdf", Text)
+            For Each Handbuch In {"PlanExKuAnGes20.pdf", "PlanEx20.pdf"}
+                Assert.Contains(" " & Path.Combine(Path.GetFullPath(Pfad_PlanEx.TrimEnd("\"c)), Handbuch) & vbLf, Text)
+            Next
         Finally
             Environment.SetEnvironmentVariable("PDFREADER_LOG", Nothing)
             File.Delete(Log)
