@@ -18,11 +18,12 @@ Public Class Form38
                          "bitte an die in der Programmdokumentation genannte Adresse für Freischaltungen senden."
         Me.Button1.Text = "E-Mail erstellen"
         '
-        'Button2  (Kopieren)
+        'Button2  (Kopieren): wie Button1 und Button3, die FormAntrag schon an die Schrift angepasst hat,
+        'mittig zwischen beiden
         '
-        Me.Button2.Location = New System.Drawing.Point(166, 312)
+        Me.Button2.Location = New System.Drawing.Point((Me.Button1.Left + Me.Button3.Left) \ 2, Me.Button1.Top)
         Me.Button2.Name = "Button2"
-        Me.Button2.Size = New System.Drawing.Size(140, 28)
+        Me.Button2.Size = Me.Button1.Size
         Me.Button2.TabIndex = 14
         Me.Button2.Text = "Antragstext kopieren"
         Me.Button2.UseVisualStyleBackColor = True

@@ -51,6 +51,9 @@ Public Class Form39
         Dim Geraet As String
 
         If RadioButton2.Checked Then Geraet = "Notebook" Else Geraet = "Desktop-PC"
+        ' Die Druckseite von libgdiplus (Mono außerhalb von Windows) misst in Punkt (1/72 Zoll) und
+        ' übergeht PageUnit; MarginBounds und die Abstände hier sind wie unter Windows in 1/100 Zoll.
+        If Environment.OSVersion.Platform <> PlatformID.Win32NT Then e.Graphics.ScaleTransform(0.72F, 0.72F)
 
         e.Graphics.DrawString("Antrag auf Freischaltung", Titel, Brushes.Black, x, y)
         y += 40

@@ -46,10 +46,6 @@ Partial Public Class Form5
     Friend WithEvents RadioButton21 As System.Windows.Forms.RadioButton
     Friend WithEvents TextBox18 As System.Windows.Forms.TextBox
 
-    ''' <summary>
-    ''' Any result other than OK leaves the preview and GrundFarbe unchanged, but the lines below
-    ''' still run after the dialog closes.
-    ''' </summary>
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Me.Close() 'Form5 closing
     End Sub
@@ -68,14 +64,14 @@ Partial Public Class Form5
             GrundFarbe = ColorDialog1.Color
             PictureBox13.BackColor = ColorDialog1.Color
             PictureBox13.Refresh()
-        End If
 
-        ColorConverter = New ColorConverter
-        NeuColor = ColorConverter.ConvertToString(ColorDialog1.Color)
-        EigColor = NeuColor
-        ' 0 marks a user-defined colour. P01 checks none of RadioButton1 to RadioButton8 for it
-        ' and shows GrundFarbe in PictureBox13 instead of Silver.
-        GrundFarbeNr = 0
+            ColorConverter = New ColorConverter
+            NeuColor = ColorConverter.ConvertToString(ColorDialog1.Color)
+            EigColor = NeuColor
+            ' 0 marks a user-defined colour. P01 checks none of RadioButton1 to RadioButton8 for it
+            ' and shows GrundFarbe in PictureBox13 instead of Silver.
+            GrundFarbeNr = 0
+        End If
     End Sub
 
     Private Sub PictureBox1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox1.Click

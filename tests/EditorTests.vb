@@ -660,6 +660,8 @@ Public Class EditorTests
                                    Standard = d.TextBox9.Text
                                    d.TextBox9.Text = "250"
                                    d.CheckBox2.Checked = True      ' Oberleitung
+                                   Bedienen(Function(c) c.Text = "Color", Sub(c) c.CancelButton.PerformClick())
+                                   d.Button4.PerformClick()        ' Farbe wählen, abgebrochen
                                    d.Button1.PerformClick()
                                End Sub)
             Ausloesen(f.PictureBox7, "OnClick", EventArgs.Empty)
@@ -668,6 +670,7 @@ Public Class EditorTests
             Assert.Contains("LgBahnst  =250", File.ReadAllLines(Parameter))
             Assert.Contains("Oberleitg =J", File.ReadAllLines(Parameter))
             Assert.Contains("EigColor  =White", File.ReadAllLines(Parameter))
+            Assert.Contains("PlanColor =1", File.ReadAllLines(Parameter))     ' Standardwerte: RadioButton1
             Assert.Equal(250, Vor_LgBahnst)
         Finally
             Schliessen(f)

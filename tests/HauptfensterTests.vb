@@ -146,7 +146,9 @@ Public Class HauptfensterTests
     <Fact>
     Public Sub Antrag_per_Post_wird_mit_allen_Angaben_gedruckt()
         Dim Fsc As String = Pfad_PlanEx & "Plx261.fsc"
-        Dim Antrag As String = ""
+        Dim Antrag As String = "", Gedruckt As String = ""
+        Dim Ablage = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")   ' cups-pdf, stubs/setup.sh
+        Dim Frueher = If(Directory.Exists(Ablage), Directory.GetFiles(Ablage), New String() {})
         File.Move(Fsc, Fsc & ".weg")
         Try
             ' Schlüsselteile wie in Form3_Main_Load vor P90
@@ -159,7 +161,7 @@ Public Class HauptfensterTests
                                                   d.Button3.PerformClick()
                                               End Sub),
                                  New Schritt With {.Name = "Drucken", .Passt = Function(d) d.Modal AndAlso d.Text = "Print",
-                                                   .Tun = Sub(d) Alle(Of Button)(d).First(Function(b) b.Text = "Cancel").PerformClick()})
+                                                   .Tun = Sub(d) d.AcceptButton.PerformClick()})
             Dim KzFehler As Boolean
             P90_RegistryEintraege(KzFehler, Hauptform)
             Assert.True(KzFehler)
@@ -167,6 +169,16 @@ Public Class HauptfensterTests
             Assert.Equal({"Form37", "Form39", "Drucken"}, Gesehen)
             Assert.Equal("4E", Antrag.Split("#"c)(1))              ' "N" Notebook
             Assert.Equal(10, Antrag.Split("#"c)(3).Length)
+            ' Der Ausdruck hält den ganzen Antragstext; was über den Seitenrand liefe, ließe pdftotext weg.
+            For Warten = 1 To 60
+                Threading.Thread.Sleep(500)
+                Dim Neu = If(Directory.Exists(Ablage), Directory.GetFiles(Ablage).Except(Frueher).ToArray(), Frueher.Take(0).ToArray())
+                If Neu.Length = 0 Then Continue For
+                Dim p = Process.Start(New ProcessStartInfo("pdftotext", """" & Neu(0) & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+                Gedruckt = p.StandardOutput.ReadToEnd() : p.WaitForExit()
+                If Gedruckt.Contains("Antragstext") Then File.Delete(Neu(0)) : Exit For
+            Next
+            Assert.Contains(Antrag, Gedruckt.Replace(" ", "").Replace(vbLf, ""))
         Finally
             Halt()
             File.Move(Fsc & ".weg", Fsc)
