@@ -172,7 +172,7 @@ Public Class HauptfensterTests
             ' Der Ausdruck hält den ganzen Antragstext; was über den Seitenrand liefe, ließe pdftotext weg.
             For Warten = 1 To 60
                 Threading.Thread.Sleep(500)
-                Dim Neu = If(Directory.Exists(Ablage), Directory.GetFiles(Ablage).Except(Frueher).ToArray(), Frueher.Take(0).ToArray())
+                Dim Neu = If(Directory.Exists(Ablage), Directory.GetFiles(Ablage).Except(Frueher).ToArray(), New String() {})
                 If Neu.Length = 0 Then Continue For
                 Dim p = Process.Start(New ProcessStartInfo("pdftotext", """" & Neu(0) & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
                 Gedruckt = p.StandardOutput.ReadToEnd() : p.WaitForExit()
