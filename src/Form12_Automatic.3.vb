@@ -227,7 +227,7 @@ Partial Public Class Form12_Automatic
             .Columns.Item(8).TextAlign = HorizontalAlignment.Left
 
             PlanEx_Main.P94_BuchstabenKennungErmitteln(PlanEx_Main.DiPla_StartGleis(d), cBuchst1)
-            ListViewItem1.SubItems.Add(CStr(cBuchst1))
+            ListViewItem1.SubItems.Add(SpalteStart)
             ListViewItem1.SubItems.Add(SpalteZiele)
             ListViewItem1.SubItems.Add(SpalteWeg)
             ListViewItem1.SubItems.Add(SpalteZuege)
@@ -248,6 +248,7 @@ Partial Public Class Form12_Automatic
     Private Sub P10_ReferenzTabellenAufbauen(ByRef DSN As String)
 
         Dim xrf As XmlTextReader = New XmlTextReader(DSN)
+        Try
         ' No external resources such as a DTD are resolved while reading.
         xrf.XmlResolver = Nothing
         Dim ix As Byte
@@ -403,7 +404,9 @@ Partial Public Class Form12_Automatic
             End Select
 
         Loop
-        xrf.Close()
+        Finally
+            xrf.Close()
+        End Try
 
 
         ' ------------------------------------------------ Änderung  1.8.3 ?
