@@ -22,6 +22,7 @@ Partial Public Class Form12_Automatic
         Dim XmlRead As XmlTextReader = New XmlTextReader(DSN)
         XmlRead.XmlResolver = Nothing
         Dim XmlWrite As XmlTextWriter = New XmlTextWriter(Pfad_PlanEx & "TempFile\PlxTemp1.Xml", XMLCodeAuswahl)
+        Try
         KzLeer = XmlRead.IsEmptyElement
         AnzReads = 0
         Plx_VersNr = Nothing
@@ -60,6 +61,7 @@ Partial Public Class Form12_Automatic
                                 Select Case Xml_NodeType(VI)
                                     Case XmlNodeType.Element
                                         XmlWrite.WriteStartElement(Xml_Name(VI))
+                                        If Xml_NodeType(VI + 1) <> XmlNodeType.Attribute And Xml_KzLeer(VI) Then XmlWrite.WriteEndElement()
                                     Case XmlNodeType.Attribute
                                         XmlWrite.WriteAttributeString(Xml_Name(VI), Xml_Value(VI))
                                         ' The look-ahead stays in range because P13 always leaves
@@ -87,7 +89,7 @@ Partial Public Class Form12_Automatic
                             ' The Gleis end tag itself is never buffered, so it is written here.
                             XmlWrite.WriteEndElement()
 
-                        ElseIf EEP_Stil = "101" Or EEP_Stil = "127" Or EEP_Stil = "320" Then
+                        ElseIf EEP_Stil = "101" Or EEP_Stil = "127" Or EEP_Stil = "319" Or EEP_Stil = "320" Then
                             P95_InfoVersionsKontrolle(KzFehler)             'Info zu nicht beachteten GleisId's
                             Plx_VersNr = Nothing
                             ' On error both files are closed at once, so the copy ends at this
@@ -162,10 +164,13 @@ Partial Public Class Form12_Automatic
             End Select
         Loop
 
-Rücksprung:
-        XmlRead.Close()
+        Finally
+            XmlRead.Close()
 
-        XmlWrite.Close()
+            XmlWrite.Close()
+        End Try
+
+Rücksprung:
 
     End Sub
 
@@ -235,7 +240,7 @@ Rücksprung:
                     Select Case Tak_Typ(TZ)
 
                         Case "W"
-                            Pos = TZ
+                            If Not KzKeyId Then Pos = TZ
                             KzKontZiel = True
                             Tak_EEPKontaktZiel(TZ) = EEP_KoZiel_High
                         Case "X"
@@ -246,7 +251,7 @@ Rücksprung:
                             Tak_EEPKontaktZiel(TZ) = EEP_KoZiel_High
                             KeyIdMast = EEP_KoZiel_High
                         Case Else
-                            Pos = TZ
+                            If Not KzKeyId Then Pos = TZ
                             ' Entries of other types with function "K" get no contact number.
                             If Tak_Funktion(TZ) <> "K" Then
                                 KzKontZiel = True
@@ -259,7 +264,7 @@ Rücksprung:
             End If
         Next
 
-        ' Pos is the last matching entry and stays 0 when nothing matched. TZNr and TZAdr are used
+        ' Pos is the "X" entry if one matched, else the last matching entry, and stays 0 when nothing matched. TZNr and TZAdr are used
         ' only when a key id was assigned.
         TZNr = Tak_ZielNr(Pos)
         TZAdr = Tak_ZielAdresse(Pos)
@@ -359,6 +364,7 @@ Rücksprung:
         Next
 
         XmlRead = New XmlTextReader(DS)
+        Try
         XmlRead.XmlResolver = Nothing
 
         Do While XmlRead.Read
@@ -415,7 +421,9 @@ Rücksprung:
             End Select
         Loop
 
-        XmlRead.Close()
+        Finally
+            XmlRead.Close()
+        End Try
 
         KzFehler = False
         ' Stops at the first error. Either a number is referenced but held by no track, or it is
