@@ -66,7 +66,7 @@ Partial Public Class Form12_Automatic
         'Xml-reader/writer deklarieren
         Dim xmlread As XmlTextReader
 
-        Dim xmlwrite As XmlTextWriter
+        Dim xmlwrite As XmlTextWriter = Nothing
         Dim i1 As Long
         Dim NodeType As XmlNodeType
         Dim KzLeer As Boolean
@@ -113,6 +113,7 @@ Partial Public Class Form12_Automatic
         '---------------------------------------------------------------------
         'xml-reader (öffnen); xml-writer deklarieren
         xmlread = New XmlTextReader(PlanEx_Main.Pfad_PlanEx & "TempFile\PlxTemp2.Xml")
+        Try
         ' With no resolver, external DTDs and entities are not fetched while reading.
         xmlread.XmlResolver = Nothing
         ' A UTF8Encoding made with the plain constructor writes no byte order mark.
@@ -179,6 +180,7 @@ Partial Public Class Form12_Automatic
                                 ' number.
                                 If PlanEx_Main.Tak_KontaktAdresseTyp(i1) = Plx_SchaltKreis And PlanEx_Main.Tak_KontaktAdresse(i1) = Plx_GleisNr Then
                                     P31_KontakteUndSignaleErstellen(i1)
+                                    If PlanEx_Main.KzFehler = True Then Exit Do
                                 End If
                             Next i1
                             'GBS-Höhe auf BergAnfHöhe runden
@@ -212,6 +214,9 @@ Partial Public Class Form12_Automatic
                                 Case XmlNodeType.Element
                                     'Elementeigenschaft ausschreiben (<Element)
                                     xmlwrite.WriteStartElement(Xml_Name(i1))
+                                    If Xml_NodeType(i1 + 1) <> XmlNodeType.Attribute And Xml_KzLeer(i1) = True Then
+                                        xmlwrite.WriteEndElement()
+                                    End If
 
                                 Case XmlNodeType.Attribute
                                     'Attributeigenschaft ausschreiben (Ename="Werte")
@@ -356,15 +361,17 @@ Partial Public Class Form12_Automatic
             End Select
         Loop
 
-        'xml-reader und-writer schließen
-        xmlread.Close()
-        xmlwrite.Close()
+        Finally
+            'xml-reader und-writer schließen
+            xmlread.Close()
+            If xmlwrite IsNot Nothing Then xmlwrite.Close()
+        End Try
     End Sub
 
     Private Sub P31_KontakteUndSignaleErstellen(ByRef x As Short)
 
-        ' The flag is cleared for every contact, so a flag set by one contact of a track is
-        ' overwritten by the next contact.
+        ' The flag is cleared for every contact. The caller stops at the first contact of a
+        ' track that sets it.
         PlanEx_Main.KzFehler = False
 
         ' Contact types not listed here produce nothing.
