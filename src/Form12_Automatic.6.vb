@@ -249,8 +249,8 @@ Partial Public Class Form12_Automatic
         ' Signalname aufbereiten
         '
         Do
-            ' The loop ends only once the .ini file exists; each miss reports H-F12-P4201 and
-            ' retries with SigNameV_KoA.
+            ' The loop ends once the .ini file exists; each miss reports H-F12-P4201 and
+            ' retries with SigNameV_KoA, unless that name itself was already missing.
             Dateiname = Pfad_EEP & "Signale\Signale\" & Tak_Signal(x) & ".ini"
             If File.Exists(Dateiname) = True Then Exit Do
             Call P98_FehlerBehandlungGrundstellen()
@@ -260,6 +260,10 @@ Partial Public Class Form12_Automatic
             Fehl_Inserts(1) = SigNameV_KoA          ' Ersatz Signal-Name
             Fehl_Detail = True
             Call P99_FehlerBehandlung()
+            If Tak_Signal(x) = SigNameV_KoA Then
+                KzFehler = True
+                Exit Sub
+            End If
             Tak_Signal(x) = SigNameV_KoA
         Loop
         '
