@@ -612,7 +612,7 @@ Weiter:
         UmkParmValue(9) = SoundNr
 
         'UmkParmValue(25): Kontaktbedingungs-Code
-        If PlanEx_Main.Tak_BedValue(x) = 0 Then
+        If PlanEx_Main.Tak_BedSchaltNr(x) = 0 Then
             'keine Bedingung
             UmkParmValue(25) = 0
         Else
