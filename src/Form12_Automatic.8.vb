@@ -101,6 +101,7 @@ Partial Public Class Form12_Automatic
                             GBS_NeueZeile = False
                         End If
                         Xml_Value(Ix + 3) = GBS_HoeheOben.ToString
+                        Call P11_PunktKommaWandlung("KtoP", Xml_Value(Ix + 3))
                         Exit For
                     End If
                 End If
@@ -287,6 +288,7 @@ Partial Public Class Form12_Automatic
         ' With no resolver, external DTDs or entities referenced by the temp file are not fetched.
         myXmlTextReader.XmlResolver = Nothing
         Dim myXmlTextWriter As New XmlTextWriter(Dn, UTF8)
+        Try
 
         Empty = myXmlTextReader.IsEmptyElement
 
@@ -314,6 +316,7 @@ Partial Public Class Form12_Automatic
                             Select Case Xml_NodeType(JxOld)
                                 Case XmlNodeType.Element
                                     myXmlTextWriter.WriteStartElement(Xml_Name(JxOld))
+                                    If Xml_NodeType(JxOld + 1) <> XmlNodeType.Attribute And Xml_KzLeer(JxOld) Then myXmlTextWriter.WriteEndElement()
                                 Case XmlNodeType.Attribute
                                     myXmlTextWriter.WriteAttributeString(Xml_Name(JxOld), Xml_Value(JxOld))
                                     ' An empty element is closed right after its last attribute,
@@ -422,8 +425,10 @@ Weiter:
 
         Loop
 
-        myXmlTextReader.Close()
-        myXmlTextWriter.Close()
+        Finally
+            myXmlTextReader.Close()
+            myXmlTextWriter.Close()
+        End Try
     End Sub
 
 End Class
