@@ -212,6 +212,7 @@ Partial Public Class Form12_Automatic
         Dim reader As New XmlTextReader(Pfad_PlanEx + "TempFile\PlxTemp1.Xml")
         reader.XmlResolver = Nothing
         Dim writer As New XmlTextWriter(Pfad_PlanEx + "TempFile\PlxTemp2.Xml", enc)
+        Try
 
         ElementLeer = reader.IsEmptyElement
         AnzReads = 0
@@ -309,8 +310,10 @@ Partial Public Class Form12_Automatic
                     writer.WriteEndElement()
             End Select
         Loop
-        reader.Close()
-        writer.Close()
+        Finally
+            reader.Close()
+            writer.Close()
+        End Try
     End Sub
     Private Sub P63_SoundsErstellen()
         Dim SIndex As Byte
@@ -397,7 +400,10 @@ Partial Public Class Form12_Automatic
             TextZeile = OpenFileDialog1.FileName
             P53_AnlagenLaden(TextZeile, "F12")
             P65_BlockParameterLesen(GlAnl_Winkel, GlAnl_Abstand, GlAnl_Radius, 1)
-            If KzGeneralStop Then Me.Close()
+            If KzGeneralStop Then
+                Me.Close()
+                Exit Sub
+            End If
             If KzRel1X_Anlage Then
                 ' -------------------------
                 P98_FehlerBehandlungGrundstellen()
@@ -407,6 +413,7 @@ Partial Public Class Form12_Automatic
                 P99_FehlerBehandlung()
                 ' -------------------------
                 Me.Close()
+                Exit Sub
             End If
             'Das Fenster "Schaltplan der Anlage aufbauen
             GroupBox4.Text = "Schaltplan der Anlage " + GlAnl_Name
@@ -460,6 +467,7 @@ Partial Public Class Form12_Automatic
         TexZuege = GlAnl_EEPAnlage
         Dim reader As New XmlTextReader(TexZuege)
         reader.XmlResolver = Nothing
+        Try
         'Xmlvorlage nach EEP-FZG durchsuchen und einlesen
         '------------------------------------------------
         ZugInd = 0
@@ -504,7 +512,9 @@ Partial Public Class Form12_Automatic
             End Select
 
         Loop
-        reader.Close()
+        Finally
+            reader.Close()
+        End Try
     End Sub
     Private Sub P93_IndexZugInd()
         ' Grows ZugTab by 10 before ZugInd reaches the last slot, so ZugInd is always a valid
