@@ -122,7 +122,7 @@ Partial Class Form12_Automatic
         '
         Me.KontakteErmittelnToolStripMenuItem.Image = My.Resources.Resources.Sym_Toolbox_Kontakt
         Me.KontakteErmittelnToolStripMenuItem.Name = "KontakteErmittelnToolStripMenuItem"
-        Me.KontakteErmittelnToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Alt Or System.Windows.Forms.Keys.K), System.Windows.Forms.Keys)
+        Me.KontakteErmittelnToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Alt Or System.Windows.Forms.Keys.O), System.Windows.Forms.Keys)
         Me.KontakteErmittelnToolStripMenuItem.Size = New System.Drawing.Size(287, 22)
         Me.KontakteErmittelnToolStripMenuItem.Text = "Kontakte ermitteln"
         Me.KontakteErmittelnToolStripMenuItem.ToolTipText = "Ermöglicht, Kontakte zu Weichen und Signalen innerhalbt der eingelesenen EEP-Anla" & _
@@ -132,7 +132,7 @@ Partial Class Form12_Automatic
         '
         Me.InfoZuDenAnmeldeKontaktenToolStripMenuItem.Image = My.Resources.Resources.Sym_Toolbox_Kontakt
         Me.InfoZuDenAnmeldeKontaktenToolStripMenuItem.Name = "InfoZuDenAnmeldeKontaktenToolStripMenuItem"
-        Me.InfoZuDenAnmeldeKontaktenToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Alt Or System.Windows.Forms.Keys.I), System.Windows.Forms.Keys)
+        Me.InfoZuDenAnmeldeKontaktenToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Alt Or System.Windows.Forms.Keys.A), System.Windows.Forms.Keys)
         Me.InfoZuDenAnmeldeKontaktenToolStripMenuItem.Size = New System.Drawing.Size(287, 22)
         Me.InfoZuDenAnmeldeKontaktenToolStripMenuItem.Text = "Info zu den Anmelde-Kontakten"
         Me.InfoZuDenAnmeldeKontaktenToolStripMenuItem.ToolTipText = "Öffent ein Fenster mit Anzeige der seleltiven Anmelde-Kontakte je Startgleis"
@@ -197,7 +197,7 @@ Partial Class Form12_Automatic
         '
         Me.DemoAnlagenToolStripMenuItem.Image = My.Resources.Resources.Sym_Toolbox_Info
         Me.DemoAnlagenToolStripMenuItem.Name = "DemoAnlagenToolStripMenuItem"
-        Me.DemoAnlagenToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Alt Or System.Windows.Forms.Keys.I), System.Windows.Forms.Keys)
+        Me.DemoAnlagenToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Alt Or System.Windows.Forms.Keys.D), System.Windows.Forms.Keys)
         Me.DemoAnlagenToolStripMenuItem.Size = New System.Drawing.Size(211, 22)
         Me.DemoAnlagenToolStripMenuItem.Text = "Demo-Anlagen"
         '
