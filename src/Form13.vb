@@ -37,12 +37,14 @@ Public Class Form13
         Else
             Dim Form14 As New Form14
             Form14.ShowDialog()
+            Form14.Dispose()
         End If
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         Dim Form32 As New Form32
         Form32.ShowDialog()
+        Form32.Dispose()
     End Sub
 
     Private Sub P01_AnzeigenVorbereiten()
