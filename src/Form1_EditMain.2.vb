@@ -106,7 +106,7 @@ Partial Public Class Form1_EditMain
         TextBox8.Text = GlAnl_Stil
         GroupBox4.Text = GlAnl_Name
         GroupBox4.BackColor = Color.LightSteelBlue
-        DetailAnzeigeEinschaltenToolStripMenuItem.ForeColor = Color.Black
+        If GlAnl_Name <> Nothing Then DetailAnzeigeEinschaltenToolStripMenuItem.ForeColor = Color.Black
         DetailAnzeigeAusschaltenToolStripMenuItem.ForeColor = Color.LightGray
         KzDetailAnzeige = False
 
