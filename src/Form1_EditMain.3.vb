@@ -346,6 +346,7 @@ Partial Public Class Form1_EditMain
         ' runs only after OK, ahead of the write.
         If SaveFileDialog1.ShowDialog() = DialogResult.OK Then
             P50_SaveFileDialog1(Me)
+            If InStr(GlAnl_PfadName, "Anlagen_20\") = 0 Then Exit Sub
             P51_AnlagenDateiSchreiben(Me)
         End If
 
@@ -496,6 +497,7 @@ Partial Public Class Form1_EditMain
 
         Dim ff As New Form22
         ff.ShowDialog()
+        ff.Dispose()
 
     End Sub
 
@@ -549,6 +551,7 @@ Partial Public Class Form1_EditMain
         SaveFileDialog1.FileName = GlAnl_Name           'Filename = Anlagenname
         If SaveFileDialog1.ShowDialog() = DialogResult.OK Then
             P50_SaveFileDialog1(Me)
+            If InStr(GlAnl_PfadName, "Anlagen_20\") = 0 Then Exit Sub
             P51_AnlagenDateiSchreiben(Me)
         End If
 
@@ -618,9 +621,10 @@ Partial Public Class Form1_EditMain
 
             'if general stop pressed?
             If KzGeneralStop = True Then
-                ' Close does not leave this method, so the header and text boxes below are still
-                ' filled.
+                ' Close does not leave this method, so it is left here before the header and text
+                ' boxes below are filled.
                 Me.Close()
+                Exit Sub
             End If
 
             'Überschrift eintragen
@@ -657,6 +661,7 @@ Partial Public Class Form1_EditMain
 
         Dim pi As New Form13
         pi.ShowDialog()
+        pi.Dispose()
 
     End Sub
 
@@ -675,6 +680,7 @@ Partial Public Class Form1_EditMain
 
         Dim df As New Form5
         df.ShowDialog()
+        df.Dispose()
 
         '-------------------------------------  Programm fortsetzen
         'Anzeige Edit's
