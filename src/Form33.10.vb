@@ -267,10 +267,9 @@ Partial Public Class Form33
         Next f
         e = 0
         KzGemPassZieKonflikt = False
-        For b = 0 To PlanEx_Main.DiPla_DimPassZie
-            ' f again is the number of target tracks from the counting loop above. Only values 0
-            ' to DiPla_DimPassZie are tested, and PassZieZaehler has upper bound 51, so
-            ' DiPla_DimPassZie must not exceed 51 here.
+        For b = 0 To UBound(PassZieZaehler)
+            ' f again is the number of target tracks from the counting loop above. Every value
+            ' counted in PassZieZaehler, 0 to its upper bound 51, is tested.
             If PassZieZaehler(b) = f Then
                 KzGemPassZieKonflikt = True
                 PlanEx_Main.DiPla_GemPassZieKonflikte(d, e) = b
