@@ -215,11 +215,11 @@ Partial Public Class Form33
   Private Sub P4104_Zweitweg_SchaltOhneZweitwegBedingung()                  'Schalt, wenn Weiche danach is
     'Schalt rechts platzieren
     SteuStreck_Symbol(StX + 3, StY) = 0  'Übergang
-    SteuStreck_Ausrichtung(StX + 3, StY + 1) = 0
+    SteuStreck_Ausrichtung(StX + 3, StY) = 0
     SteuStreck_Symbol(StX + 4, StY) = 0  'Übergang
-    SteuStreck_Ausrichtung(StX + 4, StY + 1) = 0
+    SteuStreck_Ausrichtung(StX + 4, StY) = 0
     SteuStreck_Symbol(StX + 5, StY) = 5  ' HDWeiche mit AngSymbol links 
-    SteuStreck_Ausrichtung(StX + 5, StY + 1) = 1
+    SteuStreck_Ausrichtung(StX + 5, StY) = 1
   End Sub
 
   ''' <summary>
