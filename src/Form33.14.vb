@@ -54,6 +54,7 @@ Partial Public Class Form33
         ' Datei öffnen
         BlockBinary = New FileStream(BlockDateiName & "\" & GlAnl_Name & "_STA.bl9", FileMode.Create)
         BlockWriter = New BinaryWriter(BlockBinary)
+        Try
 
         ' Example: SteuStr_Y_High 3 gives ys 4 and a height of 400 + 3 * 200 = 1000, stored as
         ' negative. SteuStr_X_High 3 gives a width of 400 + 4 * 200 = 1200.
@@ -136,7 +137,9 @@ Partial Public Class Form33
 
         ' Datei schließen
         BlockBinary.Flush()
-        BlockBinary.Close()
+        Finally
+            BlockBinary.Close()
+        End Try
 
     End Sub '  Schreib alle Gleisblöcke ...
     Private Sub P55_GleisParameter(ByRef BlockBinary As FileStream, ByRef Adr_Breite_imSymbol As Single, ByRef Adr_Hoehe As Integer, ByRef LfdIdNr As Integer, _
