@@ -32,6 +32,7 @@ Partial Public Class Form33
         ' FileMode.Create overwrites an existing panel file.
         Dim BlockFileStream As New FileStream(GBS_Name & "\" & PlanEx_Main.GlAnl_Name & "_GBS.bl9", FileMode.Create)
         Dim BlockBinary As Object = New BinaryWriter(BlockFileStream)
+        Try
 
         ' yh must not be below yl, or the Byte subtraction overflows. Example: yl = 2, yh = 5
         ' gives 4 rows.
@@ -174,7 +175,9 @@ Partial Public Class Form33
         TextBox2.Text = ""
 
         BlockFileStream.Flush()
-        BlockFileStream.Close()
+        Finally
+            BlockFileStream.Close()
+        End Try
     End Sub
 
     Private Sub P66_GleisParameter(ByRef BlockBinary As FileStream, _
@@ -295,7 +298,7 @@ Partial Public Class Form33
                             ErstFolge2 = 1  ' Gilt nur für ErstFolge3/4 = 0 bei GBS / SBS / Text
                         Case 0  '   0 Grad
                             VerbAnf_ID = LfdIdNr - 1
-                            VerbAnf_Sig = LfdSigNrGBS(VerbAnf_ID - 1)
+                            VerbAnf_Sig = LfdSigNrGBS(VerbAnf_ID)
                             ErstFolge1 = 2
                             VerbEnd_ID = 0
                             VerbEnd_Sig = 0
@@ -306,18 +309,18 @@ Partial Public Class Form33
                 Select Case Ausgang
                     Case Is = 2
                         VerbAnf_ID = LfdIdNr - 1
-                        VerbAnf_Sig = LfdSigNrGBS(VerbAnf_ID - 1)
+                        VerbAnf_Sig = LfdSigNrGBS(VerbAnf_ID)
                         VerbEnd_ID = LfdIdNr + 1
-                        VerbEnd_Sig = LfdSigNrGBS(VerbEnd_ID + 1)
+                        VerbEnd_Sig = LfdSigNrGBS(VerbEnd_ID)
                         ErstFolge1 = 1
                         ErstFolge2 = 1  ' Gilt nur für ErstFolge3/4 = 0 bei GBS / SBS / Text
                     Case Else
                         If Ausgang <> 1 Then
                             VerbAnf_ID = LfdIdNr - 1
-                            VerbAnf_Sig = LfdSigNrGBS(VerbAnf_ID - 1)
+                            VerbAnf_Sig = LfdSigNrGBS(VerbAnf_ID)
                         End If
                         VerbEnd_ID = LfdIdNr + 1
-                        VerbEnd_Sig = LfdSigNrGBS(VerbEnd_ID + 1)
+                        VerbEnd_Sig = LfdSigNrGBS(VerbEnd_ID)
                         ErstFolge1 = 2
                         ErstFolge2 = 1  ' Gilt nur für ErstFolge3/4 = 0 bei GBS / SBS / Text
                 End Select
