@@ -44,11 +44,11 @@ Partial Public Class Form33
 
 P67E_10:
         ' Gesuchte Weichenstrasse
-        For StaZi = 0 To GBS_WeiStra_Dim
+        For StaZi = 0 To GBS_WeiStra_Ind - 1
 
 
             ' Routes with Start = 255 were dropped by the route search and are ignored. The loop
-            ' covers the whole allocated table up to GBS_WeiStra_Dim.
+            ' covers the stored routes below GBS_WeiStra_Ind.
             If (GBS_WeiStra_Start(StaZi) <> 255) Then
                 ' A track can be a start and a target at once, so the two flags are set
                 ' independently.
@@ -565,7 +565,7 @@ P68_40:
 
         'Füllen GBS_AnzWeiStra
         GBS_AnzWeiStra = 0
-        For GBS_Ind = 0 To GBS_WeiStra_Ind
+        For GBS_Ind = 0 To GBS_WeiStra_Ind - 1
             If (GBS_WeiStra_Start(GBS_Ind) <> 255) Then
                 GBS_AnzWeiStra = GBS_AnzWeiStra + 1
             End If
