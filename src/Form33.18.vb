@@ -555,7 +555,7 @@ nx7:
                 End If
 
 
-                If KzPassWeichenSchalten = True Or Symbol = 8 Or Symbol = 11 Then
+                If KzPassWeichenSchalten = True Or Symbol = 8 Or Symbol = 9 Or Symbol = 11 Then
                     If DiPla_Weg_V(DA, x5, j) = "P" Or Symbol = 9 Or Symbol = 10 Then
 
                         Kon_ZielTyp = "G"
