@@ -27,6 +27,7 @@ Partial Public Class Form33
         Pfadname = Pfad_PlanEx & "Einstellungen\KnotenDef1.txt"
 
         StreamReaderDatei = File.OpenText(Pfadname)
+        Try
         While StreamReaderDatei.Peek() > -1
             Zeile = StreamReaderDatei.ReadLine
             ' Only lines starting with '-' are skipped. Every other line fills the next slot.
@@ -34,16 +35,19 @@ Partial Public Class Form33
                 Kno_Q(KnotNrZ) = Mid(Zeile, 1, 3)
                 ' Column 4 is a separator and the text runs from column 5 to the end. Example:
                 ' "ABC Text" gives "ABC" and "Text".
-                Kno_Z(KnotNrZ) = Mid(Zeile, 5, Len(Zeile) - 4)
+                Kno_Z(KnotNrZ) = Mid(Zeile, 5)
                 KnotNrZ += CType(1, Byte)
             End If
         End While
+        Finally
         StreamReaderDatei.Close()
+        End Try
 
         'Lesen Knoten Suchbezeichnungen und Querfahrstrassen
         Pfadname = Pfad_PlanEx & "Einstellungen\KnotenDef2.txt"
 
         StreamReaderDatei = File.OpenText(Pfadname)
+        Try
         ' Rows of KnotenDef2 and KnotenDef3 are matched to KnotenDef1 only by their order among
         ' the lines not starting with '-'.
         KnotNrZ = 0
@@ -62,12 +66,15 @@ Partial Public Class Form33
                 KnotNrZ += CType(1, Byte)
             End If
         End While
-        StreamReaderDatei.Close()
+        Finally
+            StreamReaderDatei.Close()
+        End Try
 
         'Lesen Knoten Symbolart und GART
         Pfadname = Pfad_PlanEx & "Einstellungen\KnotenDef3.txt"
 
         StreamReaderDatei = File.OpenText(Pfadname)
+        Try
         KnotNrZ = 0
         While StreamReaderDatei.Peek() > -1
             Zeile = StreamReaderDatei.ReadLine
@@ -77,7 +84,9 @@ Partial Public Class Form33
                 KnotNrZ += CType(1, Byte)
             End If
         End While
-        StreamReaderDatei.Close()
+        Finally
+            StreamReaderDatei.Close()
+        End Try
 
         'Lesen Weichen Bezeichnung und Stellbedingungen
         Pfadname = Pfad_PlanEx & "Einstellungen\WeichenDef.txt"
@@ -86,6 +95,7 @@ Partial Public Class Form33
         ' WeichenTab_Ind is not reset here. Filling starts at its current value, and moving to the
         ' next slot is left to P73_WeichenTabErhoehen.
         StreamReaderDatei = File.OpenText(Pfadname)
+        Try
 
         While StreamReaderDatei.Peek() > -1
             Zeile = StreamReaderDatei.ReadLine
@@ -105,7 +115,9 @@ Partial Public Class Form33
                 P73_WeichenTabErhoehen()
             End If
         End While
-        StreamReaderDatei.Close()
+        Finally
+            StreamReaderDatei.Close()
+        End Try
 
         'Lesen Texte für Schattierungsscheibe DKW
         If (BS1_DKW_Laterne = False) Then
@@ -116,6 +128,7 @@ Partial Public Class Form33
             KnotNrZ = 0
             Pfadname = Pfad_PlanEx & "Einstellungen\SchaScheDKW.txt"
             StreamReaderDatei = File.OpenText(Pfadname)
+            Try
             While StreamReaderDatei.Peek() > -1
                 Zeile = StreamReaderDatei.ReadLine
                 If (Mid(Zeile, 1, 1) <> "-") Then
@@ -123,7 +136,9 @@ Partial Public Class Form33
                     KnotNrZ += CType(1, Byte)
                 End If
             End While
-            StreamReaderDatei.Close()
+            Finally
+                StreamReaderDatei.Close()
+            End Try
         End If
     End Sub
 
@@ -233,6 +248,7 @@ Partial Public Class Form33
         'Verbindung zur Datei bilden
         Dim file As New System.IO.FileStream(GlAnl_PfadName, System.IO.FileMode.Append)
         Dim sw As New System.IO.StreamWriter(file)
+        Try
 
         'alle Positionen nach einander abarbeiten
         For GBSIndex = 1 To GBS_Index
@@ -258,7 +274,9 @@ Partial Public Class Form33
             sw.WriteLine(GBSZeile)
         End If
 
-        sw.Close()
+        Finally
+            sw.Close()
+        End Try
 
     End Sub
 
@@ -268,7 +286,7 @@ Partial Public Class Form33
         ' Any NrKreis other than "S" or "G" changes nothing.
         Select Case NrKreis
             Case "S"c
-                If SigSchaltPrio_Nr > 9998 Then               'Signal im Block
+                If SteuerGleisZielNr > 9998 Then               'Signal im Block
                     P98_FehlerBehandlungGrundstellen()
                     Fehl_Art = "A"c
                     Fehl_Code = "A-F33-P9801"
