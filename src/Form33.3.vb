@@ -49,6 +49,7 @@ Partial Public Class Form33
         ' FileMode.Create overwrites an existing block file of the same name.
         Block_File = New System.IO.FileStream(PlanExOrdner & "\" & GlAnl_Name & LfdBlockNr & ".bl6", IO.FileMode.Create)
         BW = New System.IO.BinaryWriter(Block_File)
+        Try
         ' Rows in the rectangle; yh must not be below yl. With yl=2, yh=4 and GlAnl_Abstand=5 this
         ' gives 3 rows and a frame height of 400+2*500=1400, stored as -1400.
         ly = (yh - yl) + 1
@@ -192,7 +193,9 @@ Partial Public Class Form33
 
         GroupBox1.Refresh()
         Block_File.Flush()
-        Block_File.Close()
+        Finally
+            Block_File.Close()
+        End Try
 
     End Sub
 
