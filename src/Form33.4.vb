@@ -86,7 +86,7 @@ Partial Public Class Form33
                 ' made then.
                 If GlAnl_GleisSymbol(VBs, VBy) <> 255 Then               'bei "Ende" von EY-Symbol Abbruch: linkes Verbindungsgleis suchen
                     If i = 0 Then                                        'erstes Bahnsteiggleis
-                        If s = GlAnl_GleisSymbol(VBs, VBy) = 13 Then     'Block von links:
+                        If GlAnl_GleisSymbol(VBs, VBy) = 13 Then         'Block von links:
                             VerbAnf_ID = 0                               'nur bei Passierpunkte-Block
                             VerbAnf_Sig = 0
                             ErstFolge1 = 0
@@ -103,15 +103,17 @@ Partial Public Class Form33
                         Verb_Blk_r = 0
                         VerbAnf_ID = Gleis_ID - 1
                     End If
-                    VerbAnf_Sig = LfdSigNr(VerbAnf_ID)                   'Signatur
-                    P10_KorrFolgeAnf(s, r, g, Verb_Blk_s, Verb_Blk_r, 4, ErstFolge1)        'Korrektur Folgesignal PZB
+                    If VerbAnf_ID <> 0 Then                              'nicht bei Passierpunkte-Block
+                        VerbAnf_Sig = LfdSigNr(VerbAnf_ID)               'Signatur
+                        P10_KorrFolgeAnf(s, r, g, Verb_Blk_s, Verb_Blk_r, 4, ErstFolge1)    'Korrektur Folgesignal PZB
+                    End If
                 End If
             End If
             '-------------------------------Verbindung 2----------------------------------------------------
             If x <> xh Then
                 Dim VBs As Byte = x + 1                                  'vordersten Bahnsteig rechtes Nebensymbol untersuchen
                 Dim VBy As Byte = y
-                If i = 0 Then                                            'vorderstes Bahnsteiggleis
+                If GlSym_BahnstGlTeile(i + 1) = 0 Then                   'hinterstes Bahnsteiggleis
                     Verb_Blk_s = GlAnl_GleisSymbol(VBs, VBy)
                     Verb_Blk_r = GlAnl_Ausrichtung(VBs, VBy)
                 Else
@@ -124,9 +126,8 @@ Partial Public Class Form33
                     If GlSym_BahnstGlTeile(i + 1) = 0 Or i > 9 Then      'hinteres Bahnsteiggleis vorhanden?
                         VerbEnd_ID = GlAnl_GleisNrBlock(VBs, VBy) + GlNrTab(Verb_Blk_s, Verb_Blk_r, 1)
                     Else
-                        ' When VerbAnf_ID was set to Gleis_ID - 1 above, this gives Gleis_ID + 1,
-                        ' the next segment written.
-                        VerbEnd_ID = VerbAnf_ID + 2
+                        ' This gives Gleis_ID + 1, the next segment written.
+                        VerbEnd_ID = Gleis_ID + 1
                     End If
                     VerbEnd_Sig = LfdSigNr(VerbEnd_ID)                   'Signatur
                     P11_KorrFolgeEnd(s, r, g, Verb_Blk_s, Verb_Blk_r, 1, ErstFolge2)        'Korrektur Folgesignal PZB
