@@ -548,13 +548,13 @@ Partial Public Class Form33
 
                                 Solena = Solena + 1
 
-                            Loop While Solena < PlanEx_Main.DiPla_DimKnoWeg2
+                            Loop While Solena <= PlanEx_Main.DiPla_DimKnoWeg2
 
                         End If
 
                         Zaehler_Kno = Zaehler_Kno + 1
 
-                    Loop While Zaehler_Kno < PlanEx_Main.DiPla_DimKnoWeg1
+                    Loop While Zaehler_Kno <= PlanEx_Main.DiPla_DimKnoWeg1
 
                 End If
 
