@@ -44,14 +44,14 @@ Partial Public Class Form33
         If PlanEx_Main.GBS_Gewuenscht Then
             AktGBS_WeiStra = 0
             Do
+                ' After a route, AktWeiPos rests on its 128 terminator, so AktWeiPos + 1 is
+                ' the first step after it. A 255 there, or a route index past GBS_WeiStra_Dim,
+                ' is the only way out of this loop.
+                If AktGBS_WeiStra > PlanEx_Main.GBS_WeiStra_Dim Or PlanEx_Main.GBS_WeiStep_X(AktWeiPos + 1) = 255 Then
+                    Exit Do
+                End If
                 ' A route whose start is 255 is skipped, but the route index still advances.
                 If PlanEx_Main.GBS_WeiStra_Start(AktGBS_WeiStra) <> 255 Then
-                    ' After a route, AktWeiPos rests on its 128 terminator, so AktWeiPos + 1 is
-                    ' the first step after it. A 255 there, or a route index past GBS_WeiStra_Dim,
-                    ' is the only way out of this loop.
-                    If AktGBS_WeiStra > PlanEx_Main.GBS_WeiStra_Dim Or PlanEx_Main.GBS_WeiStep_X(AktWeiPos + 1) = 255 Then
-                        Exit Do
-                    End If
                     AktWeiPos = PlanEx_Main.GBS_WeiStra_ErstStep(AktGBS_WeiStra)
                     ' Each GBS route writes its turnouts from column 0 of its own row.
                     GBS_WeiStra_Weichen_Ind = 0
@@ -250,10 +250,10 @@ Partial Public Class Form33
                                     Exit Do
                                 End If
                                 I = I + 1
-                            Loop While I < PlanEx_Main.DiPla_DimWeichWeg2      '### neu ###
+                            Loop While I <= PlanEx_Main.DiPla_DimWeichWeg2      '### neu ###
                         End If
                         K = K + 1
-                    Loop While K < PlanEx_Main.DiPla_DimWeichWeg1
+                    Loop While K <= PlanEx_Main.DiPla_DimWeichWeg1
                 End If
                 ' Counts add up across all rows and target tracks, one per listing; the removal
                 ' pass below relies on this total.
