@@ -165,10 +165,10 @@ PassZie_Einzel:
                             Exit Do
                         End If
                         hp += 1
-                    Loop While hp < DiPla_DimPassZieWeg2
+                    Loop While hp <= DiPla_DimPassZieWeg2
                 End If
                 x += 1
-            Loop While x < DiPla_DimPassZieWeg1
+            Loop While x <= DiPla_DimPassZieWeg1
 
             '****************************************************************************************************
             '                   alle passiven Ziele
