@@ -610,7 +610,7 @@ Partial Public Class Form33
             P4104_Zweitweg_SchaltOhneZweitwegBedingung()
             SteuStreck_BedArt(StX + 3, StY) = "G"
             SteuStreck_BedValue1(StX + 3, StY) = z
-            SteuStreck_BedValue2(StX, StY) = 0
+            SteuStreck_BedValue2(StX + 3, StY) = 0
             SteuStreck_BedRicht(StX + 3, StY) = "N"
             SteuStreck_BedGrust(StX + 3, StY) = "N"
             P96_SteuStreckYErhoehen(2)
@@ -666,7 +666,7 @@ Partial Public Class Form33
                 j = j + 1
               End If
             Next i
-            For i = 0 To DiPla_DimPassZieWeg2 - 1
+            For i = 0 To DiPla_DimPassZieWeg2
               If DiPla_KonfliktPassZieWeg2(z, 0, i) Then
                 Select Case j
                   Case 1
@@ -698,6 +698,7 @@ Partial Public Class Form33
             SteuStreck_BedRicht(StX + 4, StY) = "N"
             SteuStreck_BedGrust(StX + 4, StY) = "N"
             P96_SteuStreckYErhoehen(2)
+            YZweitwegschaltung = StY
             If YZweitwegschaltung > AdrHoechsteY_InSteu Then
               AdrHoechsteY_InSteu = YZweitwegschaltung
             End If
@@ -1310,7 +1311,7 @@ WeitBoo9:
     'ARE nach Weichenrückmeldesymbol GSRS wegen der Weichenrückmeldung
     'als zweitkriterium
     SteuStreck_Symbol(StX + 1, StY + 1) = 1
-    SteuStreck_Ausrichtung(StX + 1 + 2, StY + 1) = 0
+    SteuStreck_Ausrichtung(StX + 1, StY + 1) = 0
     Ein_GAMS_GARE_X = StX + 1
     Ein_GAMS_GARE_Y = StY + 1
     P95_SteuStreckXErhoehen(3, 0)
