@@ -351,7 +351,7 @@ Partial Public Class Form3_Main
         '
         Me.DemoAnlagenToolStripMenuItem.Image = My.Resources.Resources.Sym_Toolbox_Info
         Me.DemoAnlagenToolStripMenuItem.Name = "DemoAnlagenToolStripMenuItem"
-        Me.DemoAnlagenToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Alt Or System.Windows.Forms.Keys.D), System.Windows.Forms.Keys)
+        Me.DemoAnlagenToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Alt Or System.Windows.Forms.Keys.M), System.Windows.Forms.Keys)
         Me.DemoAnlagenToolStripMenuItem.Size = New System.Drawing.Size(211, 22)
         Me.DemoAnlagenToolStripMenuItem.Text = "Demo-Anlagen"
         '
@@ -412,7 +412,7 @@ Partial Public Class Form3_Main
         Me.Label11.AutoSize = True
         Me.Label11.BackColor = System.Drawing.Color.Transparent
         Me.Label11.Font = New System.Drawing.Font("Arial", 12.0!, CType((System.Drawing.FontStyle.Bold Or System.Drawing.FontStyle.Underline), System.Drawing.FontStyle), System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Label11.ForeColor = System.Drawing.Color.Black
+        Me.Label11.ForeColor = System.Drawing.Color.White
         Me.Label11.Location = New System.Drawing.Point(36, 32)
         Me.Label11.Name = "Label11"
         Me.Label11.Size = New System.Drawing.Size(72, 19)
