@@ -235,6 +235,7 @@ Partial Public Class Form3_Main
                             Exit Do
                         End If
                     Loop
+                    objReader.Close()
                     IndG = IndG + 1
                 End If
             Next
@@ -290,6 +291,15 @@ Partial Public Class Form3_Main
                     IndS = IndS + 1
                 End If
             Next
+            If IndS = 0 Then
+                P98_FehlerBehandlungGrundstellen()
+                Fehl_Art = "E"
+                Fehl_Code = "E-F03-FL005"
+                Fehl_Detail = True
+                P99_FehlerBehandlung()
+                Me.Close()
+                Exit Sub
+            End If
             ReDim Preserve Signale(0 To CInt(IndS - 1))
             SignaleAnz = IndS - 1
             'SigNames - vorbelegen?
@@ -439,7 +449,7 @@ Partial Public Class Form3_Main
         For indS = 5 To Len(Datensatz)
             If Mid$(Datensatz, indS, 1) = "=" Then
                 For indL = indS + 2 To Len(Datensatz)
-                    If Asc(Mid$(Datensatz, indL, 1)) <> 34 Then
+                    If Asc(Mid$(Datensatz, indL, 1)) <> 34 And indE <= Len(SuchErgebnis) Then
                         Mid$(SuchErgebnis, CInt(indE), 1) = Mid$(Datensatz, indL, 1)
                         indE = indE + 1
                     Else
@@ -584,6 +594,7 @@ Verzweig:
     Private Sub InfoToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles InfoToolStripMenuItem.Click
         Dim frm As New Form22
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
     Private Sub GBSHandbuchToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GBSHandbuchToolStripMenuItem.Click
