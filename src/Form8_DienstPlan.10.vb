@@ -23,7 +23,7 @@ Partial Public Class Form8_DienstPlan
 
                 Ziel_Gleis = DiPla_ZielGleise(DA, ZielAnz)
 
-                For DA2 = DA + 1 To DiPla_Index
+                For DA2 = DA + 1 To DiPla_Index - 1
                     For ZielAnz2 = 0 To 7
 
                         ' A value of 255 ends a row's target list, so later slots are not read.
@@ -150,6 +150,11 @@ Partial Public Class Form8_DienstPlan
                 End If
             Next Gly
         Next Glx
+        zeichnen.Dispose()
+        WechselBild.Dispose()
+        Ziffernbild_Rot.Dispose()
+        Ziffernbild_Blau.Dispose()
+        Ziffernbild_Gruen.Dispose()
         PictureBox8.Refresh()
     End Sub
     ''' <summary>
@@ -294,6 +299,9 @@ Partial Public Class Form8_DienstPlan
             Next Y_ZS1
         Next X_ZS1
         GlSym_Temp(ZoomStufe) = SymNormDrehen
+        zeichnen.Dispose()
+        SymNormBlock.Dispose()
+        SymNormOriginal.Dispose()
 
     End Sub
     ''' <summary>
@@ -350,6 +358,7 @@ Partial Public Class Form8_DienstPlan
     Private Sub P30_DetailsAnzeigen()
         Dim Detailfenster As New Form13
         Detailfenster.ShowDialog()
+        Detailfenster.Dispose()
     End Sub
     ''' <summary>
     ''' Each row whose start track has symbol 3 needs at least one row, including itself, that lists
@@ -484,10 +493,11 @@ weiter1:
 
                     For DA2 = 0 To DiPla_Index - 1
                         If DiPla_StartGleis(DA2) = Ziel_Gleis Then
-
+                            ' A row without filters runs for all trains, so it meets any other row.
+                            If Trim(DiPla_Filter(DA1, 0)) = "" Or Trim(DiPla_Filter(DA2, 0)) = "" Then GoTo weiter1
                             For Spa1 = 0 To DiPla_DimFilter
                                 For Spa2 = 0 To DiPla_DimFilter
-                                    If DiPla_Filter(DA1, Spa1) = DiPla_Filter(DA2, Spa2) Then
+                                    If DiPla_Filter(DA1, Spa1) <> "        " AndAlso DiPla_Filter(DA1, Spa1) = DiPla_Filter(DA2, Spa2) Then
                                         GoTo weiter1
                                     End If
                                 Next Spa2
