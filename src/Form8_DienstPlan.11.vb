@@ -321,6 +321,7 @@ Partial Public Class Form8_DienstPlan
         ' FileMode.Create overwrites an existing report for the same layout name.
         Dim Datei_Stream As New FileStream(Datei_Pfad, FileMode.Create)
         Dim Datei_Writer As Object = New StreamWriter(Datei_Stream)          ' Definitionsschritt 2
+        Try
 
         Dim Start_B As String
         Dim Start_C As String
@@ -372,7 +373,7 @@ Partial Public Class Form8_DienstPlan
             If PlanEx_Main.DiPla_ZielGleisPlus(k) Then
                 ' Overwrites the second character of the target list with "+"; Mid does not extend
                 ' Start_C, so nothing is added if it is shorter.
-                Mid(Start_C, 2, 1) = "+"
+                If Len(Start_C) >= 2 Then Mid(Start_C, 2, 1) = "+"
             End If
 
             Mid(Start_A, 19, Len(Start_C)) = Start_C
@@ -489,7 +490,9 @@ Partial Public Class Form8_DienstPlan
 
         ' Closing writes the remaining buffered text to the file; the message follows only after
         ' that.
-        Datei_Writer.Close()
+        Finally
+            Datei_Writer.Close()
+        End Try
 
         PlanEx_Main.P98_FehlerBehandlungGrundstellen()
         PlanEx_Main.Fehl_Art = "H"
