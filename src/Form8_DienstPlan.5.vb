@@ -206,6 +206,7 @@ Partial Public Class Form8_DienstPlan
             Next LaufIndex1
         Next LaufIndex
 
+        MyP8Graphics.Dispose()
         PictureBox8.Refresh()
 
     End Sub
@@ -314,6 +315,8 @@ Partial Public Class Form8_DienstPlan
             Next j
         Next i
 
+        MyTempGraphics.Dispose()
+        MyP8Graphics.Dispose()
         PictureBox8.Refresh()
 
     End Sub
@@ -331,6 +334,7 @@ Partial Public Class Form8_DienstPlan
             Next LaufIndex1
         Next LaufIndex
 
+        MyP8Graphics.Dispose()
         PictureBox8.Refresh()
 
     End Sub
@@ -692,6 +696,7 @@ and_nullen:
 
         MyP8Graphics = System.Drawing.Graphics.FromImage(PlanEx_Main.GlSym_Temp(PlanEx_Main.ZoomStufe))
         MyP8Graphics.DrawImage(PlanEx_Main.BuGrund(PlanEx_Main.ZoomStufe, StartZielGleisNr), 0, 0)
+        MyP8Graphics.Dispose()
 
         ' Symbols other than 3 and 12 keep only the numbered tile and are not recoloured.
         If GleisSymbol <> 3 And GleisSymbol <> 12 Then Exit Sub
