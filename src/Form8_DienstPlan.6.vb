@@ -131,6 +131,7 @@ Partial Public Class Form8_DienstPlan
         Dim gr As Graphics = Graphics.FromImage(PictureBox8.Image)
         ' Copies only Breite by Höhe pixels, taken from the top-left corner of the symbol image.
         gr.DrawImage(BildZeichnen, Pixx, Pixy, New Rectangle(0, 0, Breite, Höhe), GraphicsUnit.Pixel)
+        gr.Dispose()
         PictureBox8.Refresh()
 
     End Sub
@@ -172,6 +173,7 @@ Partial Public Class Form8_DienstPlan
 
         Dim gr As Graphics = Graphics.FromImage(PictureBox8.Image)
         gr.DrawImage(GleisSymbol, PosDx, PosDy, New Rectangle(0, 0, Breite, Höhe), GraphicsUnit.Pixel)
+        gr.Dispose()
 
         ' Mirrors the image back after drawing, so the next draw of this image starts from its
         ' stored orientation.
@@ -219,9 +221,11 @@ Partial Public Class Form8_DienstPlan
         GlAnl_StartZiel(StaZi_VerlVon_X, StaZi_VerlVon_Y) = 255
         P07_StartZielGleiseKennzeichnen(GlAnl_StartZiel(Posx, Posy), GlAnl_GleisSymbol(Posx, Posy), GlAnl_Ausrichtung(Posx, Posy))
         'Schattenbild -> Dienstbild
+        gr1.Dispose()
         gr1 = Graphics.FromImage(PictureBox8.Image)
         ' Copies GlSym_Temp back over the same area of the service picture.
         gr1.DrawImage(GlSym_Temp(ZoomStufe), Pixx, Pixy, New Rectangle(0, 0, Breite, Höhe), GraphicsUnit.Pixel)
+        gr1.Dispose()
 
         PictureBox8.Refresh()
 
