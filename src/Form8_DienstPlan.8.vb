@@ -68,6 +68,7 @@ Partial Public Class Form8_DienstPlan
                 GrafObj0 = System.Drawing.Graphics.FromImage(GlSym_Temp(PlanEx_Main.ZoomStufe))
 
                 GrafObj0.DrawImage(GlSym_WeiStra(PlanEx_Main.ZoomStufe, FahrStrassenSymbol), 0, 0)      'neues Image erzeugen
+                GrafObj0.Dispose()
 
                 ' Symbols 14 and above, including fallback 23 from P15, are looked up but never
                 ' drawn.
@@ -88,6 +89,7 @@ Partial Public Class Form8_DienstPlan
                     GrafObj0 = System.Drawing.Graphics.FromImage(PictureBox8.Image)                  'Image der PictureBox
 
                     GrafObj0.DrawImage(GlSym_Temp(PlanEx_Main.ZoomStufe), x, y)        'Einfügen des temporären Images in das GrafObj0-Image
+                    GrafObj0.Dispose()
                 End If
             Next xWeg
 
@@ -252,6 +254,7 @@ Partial Public Class Form8_DienstPlan
                     GrafObj1 = System.Drawing.Graphics.FromImage(GlSym_Temp(PlanEx_Main.ZoomStufe))
 
                     GrafObj1.DrawImage(GlSym_Bild(PlanEx_Main.ZoomStufe, ysym, 0), 0, 0)        'neues Image erzeugen
+                    GrafObj1.Dispose()
 
                     Call PlanEx_Main.P03_SymbolDrehen(ysym, Symbol_Ausrichtung, AusrGl, PlanEx_Main.ZoomStufe)
 
@@ -263,6 +266,7 @@ Partial Public Class Form8_DienstPlan
                     GrafObj1 = System.Drawing.Graphics.FromImage(PictureBox8.Image)             'Image der PictureBox
 
                     GrafObj1.DrawImage(GlSym_Temp(PlanEx_Main.ZoomStufe), x, y)        'Einfügen des temporären Images in das GrafObj1.Image
+                    GrafObj1.Dispose()
                 Else    'Symbol ist keine Drehscheibe
                     ' Start and target tracks other than the turntable are left as drawn, and
                     ' symbols 14 and above are not restored.
@@ -277,6 +281,7 @@ Partial Public Class Form8_DienstPlan
                         GrafObj1 = System.Drawing.Graphics.FromImage(GlSym_Temp(PlanEx_Main.ZoomStufe))
 
                         GrafObj1.DrawImage(GlSym_Bild(PlanEx_Main.ZoomStufe, ysym, 0), 0, 0)   'neues Image erzeugen
+                        GrafObj1.Dispose()
 
                         If Symb_Anfgl < 14 Then
                             Call PlanEx_Main.P03_SymbolDrehen(ysym, Symbol_Ausrichtung, AusrGl, PlanEx_Main.ZoomStufe)       'Drehung/Spiegelung der Symbole (Basis: Doppelweiche)
@@ -287,6 +292,7 @@ Partial Public Class Form8_DienstPlan
                             GrafObj1 = System.Drawing.Graphics.FromImage(PictureBox8.Image)                  'Image der PictureBox
 
                             GrafObj1.DrawImage(GlSym_Temp(PlanEx_Main.ZoomStufe), x, y)        'Einfügen des temporären Images in das GrafObj1.Image
+                            GrafObj1.Dispose()
                         End If
 
                     End If
