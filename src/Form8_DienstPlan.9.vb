@@ -43,7 +43,7 @@ Partial Public Class Form8_DienstPlan
                 If DiPla_ZielGleisPlus(Stind) Then
                     ' The extra-target option is marked by overwriting the second character of the
                     ' target text with "+". The text keeps its length.
-                    Mid(ZielText, 2, 1) = "+"
+                    If Len(ZielText) >= 2 Then Mid(ZielText, 2, 1) = "+"
                 End If
 
                 ' The number of extra filters shown depends on DiffBreite: 10 below 1, 15 below
@@ -262,11 +262,12 @@ Partial Public Class Form8_DienstPlan
         ' first "." after it, e.g. "...\Anlagen_20\Bahnhof.plx" gives "Bahnhof".
         For Zz = 1 To Len(GlAnl_PfadName) - 1
             If Mid(GlAnl_PfadName, Zz, 11) = "Anlagen_20\" Then           '22.2.2015   "Anlagen_2014\" in "Anlagen_20" geändert, so dass auch die anderen länger überleben können
-                ' Fifty blanks; RTrim below removes the unused tail.
-                AnlagenText = "                                                  "        'Anlagenname maximal 50 Zeichen
+                ' Fifty blanks, lengthened for a longer name; RTrim below removes the unused tail.
+                AnlagenText = "                                                  "
 
                 For Zz2 = Zz + 11 To Len(GlAnl_PfadName) - 1             'ggf. mit der Hochzählung unzulässig
                     If Mid(GlAnl_PfadName, Zz2, 1) = "." Then Exit For
+                    If Zz3 > Len(AnlagenText) Then AnlagenText = AnlagenText & " "
                     Mid(AnlagenText, Zz3, 1) = Mid(GlAnl_PfadName, Zz2, 1)
                     Zz3 = Zz3 + 1
                 Next Zz2
@@ -351,7 +352,7 @@ Partial Public Class Form8_DienstPlan
             filename = OpenFileDialog1.FileName
             P53_AnlagenLaden(filename, "F08")
             P65_BlockParameterLesen(GlAnl_Winkel, GlAnl_Abstand, GlAnl_Radius, 1)
-            If KzGeneralStop Then Me.Close()
+            If KzGeneralStop Then Me.Close() : Exit Sub
             GroupBox5.Text = GlAnl_Name
             P80_SignalDetailsErmitteln()
             P80A_SignalDetailBockSignal()       '5.7.2016
@@ -367,7 +368,7 @@ Partial Public Class Form8_DienstPlan
 
 
             P03_AnlagenDateiPruefen()
-            If KzGeneralStop Then Me.Close()
+            If KzGeneralStop Then Me.Close() : Exit Sub
             Button15.Image = ZielKonfliktAnzeigeInaktiv                 'ZielkonfliktBereich deaktivieren
             Button3.Image = ZielKnotenAnzeigeInaktiv
             KzZielKonfliktAnzeige = False
@@ -575,6 +576,7 @@ Partial Public Class Form8_DienstPlan
             If SaveFileDialog1.ShowDialog() = DialogResult.OK Then
                 ' Anlagenname herausschaffen
                 P22_SaveFileDialog1()
+                If InStr(GlAnl_PfadName, "Anlagen_20\") = 0 Then Exit Sub
                 P21_DienstPlanSpeichern()
             End If
 
