@@ -53,10 +53,11 @@ Partial Public Class PlanEx_Main
 		KzRel1X_Anlage = False
 		ExportErfolgt = False
 
-		' The reader is closed only at Anlagenladen_erfolgreich. The normal end, the unknown-name
-		' jump and the Errorhdl9 fall-through all reach that Close.
+		' The reader is closed at Anlagenladen_erfolgreich, or in the Catch when reading throws.
+		' The normal end, the unknown-name jump and the Errorhdl9 fall-through all reach that Close.
 		Dim dateiReader As System.IO.StreamReader = System.IO.File.OpenText(P53_SourceFile)
 
+		Try
 		Do While dateiReader.Peek() > -1
 			P53_EingabeZeile = dateiReader.ReadLine()
 			P45_ParmSeparieren(P53_EingabeZeile, P53_ParamName, P53_ParamWert)
@@ -630,7 +631,7 @@ Partial Public Class PlanEx_Main
                         ' A contact with an empty function jumps to Errorhdl9. That reports
                         ' A-C01-P5303 with the contact number, sets KzGeneralStop and leaves the
                         ' rest of the file unread.
-                        If Tak_Funktion(Tak_Index) = "" Then
+                        If Trim(Mid(P53_ParamWert, 112, 1)) = "" Then
                             P53_ZielNr = "Kontakt-Nr " & Tak_Index.ToString
                             P53_ZielAdr = "Parameter 'Funktion' ist leer"
                             GoTo Errorhdl9
@@ -795,6 +796,10 @@ Partial Public Class PlanEx_Main
                     GoTo Anlagenladen_erfolgreich
             End Select
 		Loop
+		Catch
+			dateiReader.Close()
+			Throw
+		End Try
 
 		GoTo Anlagenladen_erfolgreich
 
@@ -854,6 +859,7 @@ Anlagenladen_erfolgreich:
 			If KzRel1X_Anlage Then
 				Dim f16REp As New Form16
 				f16REp.ShowDialog()
+				f16REp.Dispose()
 				P55_DienstPlanLoeschen(True)
 			End If
 		End If
