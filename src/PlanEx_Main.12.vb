@@ -25,6 +25,7 @@ Partial Public Class PlanEx_Main
         Mid(Anlage_Version, 1, 26) = Pgm_Version
 
         f1 = New System.IO.FileStream(GlAnl_PfadName, IO.FileMode.Create)
+        Try
 
         ' y is declared As Object, so the writer calls below are late-bound.
         y = New System.IO.StreamWriter(f1)
@@ -167,7 +168,9 @@ Partial Public Class PlanEx_Main
         Next
 
         ' Closing the writer flushes it and closes f1.
-        y.Close()
+        Finally
+            If y Is Nothing Then f1.Close() Else y.Close()
+        End Try
         ' The changed flag is cleared only after the writer is closed, so a save that throws
         ' leaves the plan marked as changed.
         KzVeraendert = False
