@@ -92,6 +92,7 @@ Partial Public Class PlanEx_Main
         Datei = Pfad_PlanEx & "Einstellungen\Validierung2.txt"
 
         Satz = IO.File.OpenText(Datei)
+        Try
 
         While Satz.Peek() > -1
 
@@ -112,7 +113,9 @@ Partial Public Class PlanEx_Main
             End If
         End While
 
-        Satz.Close()
+        Finally
+            Satz.Close()
+        End Try
 
     End Sub
 #End Region
@@ -254,7 +257,7 @@ Partial Public Class PlanEx_Main
 
         For Bl = 1 To AnzBl
             GleisTeilY_Low(Bl) = 0
-            GleisTeilY_Low(Bl) = 0
+            GleisTeilY_High(Bl) = 0
         Next
 
         For Bl = 1 To AnzBl
@@ -437,6 +440,7 @@ Partial Public Class PlanEx_Main
         Datei = Pfad_PlanEx & "Einstellungen\Blockparm_WI.txt"
 
         Satz = File.OpenText(Datei)
+        Try
 
         While Satz.Peek() > -1
             ZeileGelesen = Satz.ReadLine
@@ -465,7 +469,9 @@ Partial Public Class PlanEx_Main
         ' outside 0 to 255 after rounding throw.
         ParmWinkel = CByte(GlAnl_Winkel)
 
-        Satz.Close()
+        Finally
+            Satz.Close()
+        End Try
 
         '2.4.10.4.4  ==========Höhenunterschiede ===================
         BlockTab_HoehenDiff(0) = 0 'cm
@@ -480,6 +486,7 @@ Partial Public Class PlanEx_Main
         Datei = Pfad_PlanEx & "Einstellungen\Blockparm_WALL.txt"
 
         Satz = File.OpenText(Datei)
+        Try
 
         While Satz.Peek() > -1
 
@@ -566,7 +573,9 @@ Partial Public Class PlanEx_Main
             End If
         End While
 
-        Satz.Close()
+        Finally
+            Satz.Close()
+        End Try
 
         '2.4.22
         '                        Gleissymbol             GleisSym                AnzGlTyp
