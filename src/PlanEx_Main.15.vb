@@ -369,6 +369,7 @@ Partial Public Class PlanEx_Main
 
                             If FG = True Then
                                 If KzFunktion = "E" Then
+                                    L = i
                                     GoTo FG_WiderspruchGleisausw
                                 Else
                                     KzFehl = True
@@ -416,8 +417,12 @@ Partial Public Class PlanEx_Main
                                 GoTo FG_WiderspruchFreimeldAbsch
                             Else
                                 KzFehl = True
+                                Quelle = ""
+                                Soll = RTrim(DiPla_Filter(L, 0))
+                                If DiPla_RoutenFilter(L) = True Then SFZ = "R" Else SFZ = "F"
                                 Call P73_WiderspruecheVerwalten(i, Quelle, QFZ, L, Soll, SFZ)
                             End If
+                            Exit For
 
                         Else
                             '
@@ -514,7 +519,12 @@ FG_NaechsteQuelle:
                     ' If either route has a blank first filter, the pair is a conflict without
                     ' comparing filters. In this block only eight blanks end a filter list; an
                     ' empty entry is compared like any other.
-                    If DiPla_Filter(i, 0) = "        " Or DiPla_Filter(L, 0) = "        " Then GoTo FG_WideUmkehr
+                    If DiPla_Filter(i, 0) = "        " Or DiPla_Filter(L, 0) = "        " Then
+                        Quelle = RTrim(DiPla_Filter(i, 0)) : Soll = RTrim(DiPla_Filter(L, 0))
+                        If DiPla_RoutenFilter(i) = True Then QFZ = "R" Else QFZ = "F"
+                        If DiPla_RoutenFilter(L) = True Then SFZ = "R" Else SFZ = "F"
+                        GoTo FG_WideUmkehr
+                    End If
 
                     For d = 0 To DiPla_DimFilter
 
