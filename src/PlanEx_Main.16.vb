@@ -74,7 +74,7 @@ Partial Public Class PlanEx_Main
         '  - die Standard-Parameterwerte  
         BlockParm_Datei = Pfad_PlanEx & "Einstellungen\Blockparm" & BlockParm_x_Art & ".txt"
         BlockParm_lesen = File.OpenText(BlockParm_Datei)
-        BlockParm_lesen = File.OpenText(BlockParm_Datei)
+        Try
         Do While BlockParm_lesen.Peek > -1
             zw_BlockParm_LesenZeile = BlockParm_lesen.ReadLine
             ' Only lines starting with "-" are skipped. A blank line reaches CByte with an
@@ -93,13 +93,16 @@ Partial Public Class PlanEx_Main
             zw_sy_Kr = Convert.ToSingle(Mid(zw_BlockParm_LesenZeile, 18, 9))
             SBlock_Laenge(sy, sx, Nr) = zw_sy_Kr
         Loop
-        BlockParm_lesen.Close()
+        Finally
+            BlockParm_lesen.Close()
+        End Try
         '    Blockparameter lesen, enthält: 
         '  - die Standard-Gleisverbindungstypen 
         '  - die Gleiskrümmungen
         '  - die Kennzeichnung der Anfangs- und Endwinkel
         BlockParm_Datei = Pfad_PlanEx & "Einstellungen\Blockparm_STEU_20.txt"
         BlockParm_lesen = File.OpenText(BlockParm_Datei)
+        Try
         Do While BlockParm_lesen.Peek > -1
             zw_BlockParm_LesenZeile = BlockParm_lesen.ReadLine
             If Mid(zw_BlockParm_LesenZeile, 1, 1) = "-" Then Continue Do
@@ -125,7 +128,9 @@ Partial Public Class PlanEx_Main
             SBlock_Fol_Abz(sy, sx, Nr) = CByte(Mid(zw_BlockParm_LesenZeile, 66, 1))
             SBlock_Fol_Koa(sy, sx, Nr) = CByte(Mid(zw_BlockParm_LesenZeile, 70, 1))
         Loop
-        BlockParm_lesen.Close()
+        Finally
+            BlockParm_lesen.Close()
+        End Try
 
     End Sub
 
@@ -195,6 +200,7 @@ SigDateiLesen:
             '      Datei mit allen Zusatzfunktionen einlesen
             If File.Exists(SigDatei) Then
                 SigDatei_or_Default = File.OpenText(SigDatei)
+                Try
                 StaZi_SigKzFunc(y) = False
                 Do While SigDatei_or_Default.Peek > -1
                     Signal_lesen_Zeile = SigDatei_or_Default.ReadLine
@@ -237,7 +243,9 @@ SigDateiLesen:
                         StaZi_SigFunName(y, 1) = "Fahrt"
                     End If
                 Loop
-                SigDatei_or_Default.Close()
+                Finally
+                    SigDatei_or_Default.Close()
+                End Try
             Else
                 ' KzMarker limits the P8000 message to the first missing file of this pass.
                 ' Later tracks are switched to the replacement name without a message.
@@ -295,11 +303,14 @@ fehler1:
         Exit Sub
 SigDateiLesen:
         SigDatei_or_Default = File.OpenText(SigDatei)
+        Try
         Do While SigDatei_or_Default.Peek > -1
             Signal_lesen_Zeile = SigDatei_or_Default.ReadLine
             If Mid(Signal_lesen_Zeile, 1, 6) = "[Func]" Then SigFuncBock = True
         Loop
-        SigDatei_or_Default.Close()
+        Finally
+            SigDatei_or_Default.Close()
+        End Try
     End Sub
 
     '____________________________________________________________________________________________
