@@ -87,11 +87,22 @@ Partial Public Class PlanEx_Main
 
         'Registry Einträge lesen und prüfen auf Aktualität
         RegistryEintrag = Registry.ClassesRoot.OpenSubKey("Software\Software Untergrund\EEXP", False)
+        If RegistryEintrag Is Nothing Then
+            P98_FehlerBehandlungGrundstellen()
+            Fehl_Art = "A"c
+            Fehl_Code = "A-C01-P9000"
+            Fehl_Detail = True
+            P99_FehlerBehandlung()
+            KzFehler = True
+            Exit Sub
+        End If
         ' The trailing backslash lets the style paths below be appended directly.
         Pfad_EEP = RegistryEintrag.GetValue("ResBase") & "\"
+        RegistryEintrag.Close()
 
         RegistryEintrag = Registry.ClassesRoot.OpenSubKey("Software\Software Untergrund\EEXP", False)
         EEP_Version = RegistryEintrag.GetValue("VERSION")
+        RegistryEintrag.Close()
         ' Pads to six digits before the text comparison. Only the two listed values pass; any
         ' other version shows A-C01-P9000 and sets KzFehler.
         EEP_VERS = EEP_Version.ToString("000000")
@@ -173,6 +184,7 @@ Partial Public Class PlanEx_Main
                     If Asc(Mid(PDFPfad, x, 1)) <> 34 Then Pfad_PDF = Pfad_PDF & Mid(PDFPfad, x, 1)
                 Next
             End If
+            RegistryEintragPDF.Close()
 
         Catch
 
@@ -223,7 +235,10 @@ Handbuch_Verknuepfung:
 
         ' Convert.ToSingle uses the current culture, so the comma is read as a decimal separator
         ' only under a culture that uses it.
-        AW = Convert.ToSingle(f)
+        If Not Single.TryParse(f, AW) Then
+            KzFehl = True
+            GoTo P93Ende
+        End If
 
         'Prüfen ob die Werte in den zugesicherten Wertegrenzen liegen
         If (AW < GLow) Or (AW > GHigh) Then
@@ -496,6 +511,7 @@ Symbol_Fehler:
         ' ERRA  Standard-Fehler: Darstellung
         '------------------------------------------------------------------------------------
         MyFormERR.ShowDialog()
+        MyFormERR.Dispose()
 
     End Sub
 #End Region
