@@ -96,11 +96,13 @@ Partial Public Class PlanEx_Main
 					'Originalsymbol in Temp holen
 					GraphC = Graphics.FromImage(GlSym_Temp(ZoomStufe_1))
 					GraphC.DrawImage(GlSym_Bild(ZoomStufe_1, Sym, Ausr), 0, 0)
+					GraphC.Dispose()
 					'Temp drehen lassen
 					P03_SymbolDrehen(Sym, IstAusr, SollAusr, ZoomStufe_1)
 					'Und wieder zurück kopieren
 					GraphC = Graphics.FromImage(GlSym_Bild(ZoomStufe_1, Sym, Ausr))
 					GraphC.DrawImage(GlSym_Temp(ZoomStufe_1), 0, 0)
+					GraphC.Dispose()
 				Next
 			Next
 		Next
@@ -259,9 +261,10 @@ Partial Public Class PlanEx_Main
 		'Symbol in Temp holen
 		Dim GraphC As Graphics = Graphics.FromImage(GlSym_Temp(ZoomStufe))
 		GraphC.DrawImage(GlSym_Bild(ZoomStufe, DrSym1, 1), 0, 0)
+		GraphC.Dispose()
 
         'Symbol drehen lassen, falls Soll- und Istrichtung nicht passen
-		If Not DrSym = Symbol_Ausrichtung Then P03_SymbolDrehen(DrSym1, Symbol_Ausrichtung, DrSym, ZoomStufe)
+		If GlSym < 14 And Not DrSym = Symbol_Ausrichtung Then P03_SymbolDrehen(DrSym1, Symbol_Ausrichtung, DrSym, ZoomStufe)
 
 		'Adresse neuer Quadrat-Mittelpunkt berechnen
 		Posx = Posx + P05_x
@@ -281,6 +284,7 @@ Partial Public Class PlanEx_Main
 		'Symbol am neuen Ziel aufmalen
 		GraphC = Graphics.FromImage(MyForm.PictureBox8.Image)
 		GraphC.DrawImage(GlSym_Temp(ZoomStufe), Pixel_x, Pixel_y)
+		GraphC.Dispose()
 
 		'Mit altem Symbol und Ausrichtung rückstimmen
 		Symbol_Alt = GlAnl_GleisSymbol(Posx, Posy)
@@ -379,6 +383,7 @@ Partial Public Class PlanEx_Main
 		' No turning is needed because the images already lie in Symbol_Ausrichtung, the
 		' orientation stored for this square.
 		GraphC.DrawImage(GlSym_Bild(ZoomStufe, GlSym1, 1), Pixel_x, Pixel_y)
+		GraphC.Dispose()
 
 		'Mit altem Symbol und Ausrichtung rückstimmen
 		Symbol_Alt = GlAnl_GleisSymbol(Posx, Posy)
@@ -444,7 +449,7 @@ Partial Public Class PlanEx_Main
 			GlAnl_Markiert(P08_Posx, P08_Posy) = P08_Funkt
 
 			'Ausrichtung für Symbolselektion setzen
-			If P08_Funkt = 3 Or P08_Funkt = 4 Then
+			If P08_Funkt = 4 Then
 				Ausr = 0
 			Else
 				Ausr = Symbol_Ausrichtung
@@ -463,6 +468,7 @@ Partial Public Class PlanEx_Main
 			End If
 			GraphC = Graphics.FromImage(GlSym_Temp(ZoomStufe))
 			GraphC.DrawImage(GlSym_Bild(ZoomStufe, GlSym2, P08_Funkt), 0, 0)
+			GraphC.Dispose()
 			'Symbol noch drehen?
 			If GlAnl_GleisSymbol(P08_Posx, P08_Posy) < 14 And Not GlAnl_Ausrichtung(P08_Posx, P08_Posy) = Ausr Then
 				P03_SymbolDrehen(GlSym2, Ausr, GlAnl_Ausrichtung(P08_Posx, P08_Posy), ZoomStufe)
@@ -480,6 +486,7 @@ Partial Public Class PlanEx_Main
 		Else
 			GraphC.DrawImage(GlSym_Temp(ZoomStufe), Pixel_x, Pixel_y)
 		End If
+		GraphC.Dispose()
 
         'Änderungskennzeichen
 		KzVeraendert = True
@@ -579,6 +586,7 @@ Partial Public Class PlanEx_Main
 				GraphC.DrawImage(GlSym_Grund(ZoomStufe_1), Pixel_x, Pixel_y)
 			Next Pixel_y
 		Next Pixel_x
+		GraphC.Dispose()
 
 		'Div. Gedöhns
 		MyForm.PictureBox8.Refresh()
@@ -656,6 +664,9 @@ Partial Public Class PlanEx_Main
 			Next
 
 		Next
+
+		GrafDC.Dispose()
+		GraphC.Dispose()
 
 		'Kennzeichen Block löschen
 		P32_BlockMarkLoeschen(MyForm)
