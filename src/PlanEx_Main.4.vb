@@ -189,6 +189,7 @@ Partial Public Class PlanEx_Main
         ' bitmap. That bitmap is rotated and then drawn over the square.
         ImageBackgr = Graphics.FromImage(GlSym_Temp(ZoomStufe))                     ' **** Ursprüngliches Symbol löschen
         ImageBackgr.DrawImage(GlSym_Bild(ZoomStufe, Symbol, 1), 0, 0)
+        ImageBackgr.Dispose()
 
         ' No rotation is done when the target equals Symbol_Ausrichtung, so the base image is
         ' drawn unchanged.
@@ -204,6 +205,7 @@ Partial Public Class PlanEx_Main
 
         Gr = Graphics.FromImage(MyForm.PictureBox8.Image)                           ' **** Neues Symbol aufzeichnen
         Gr.DrawImage(GlSym_Temp(ZoomStufe), pos_x, pos_y)
+        Gr.Dispose()
 
     End Sub                                                 '#############################################################
     Public Shared Sub P17_LoeschenPlanQuadrat(ByRef MyForm As Form1_EditMain)    '#### Planquadrat löschen
@@ -232,6 +234,7 @@ Partial Public Class PlanEx_Main
         pos_y = Posy * GrPlanQua
         ImageBackgr = Graphics.FromImage(MyForm.PictureBox8.Image)                  ' **** Symbol löschen
         ImageBackgr.DrawImage(GlSym_Grund(ZoomStufe), pos_x, pos_y)
+        ImageBackgr.Dispose()
 
         P09_KopierSymboleGrundst(MyForm)
 
@@ -295,15 +298,16 @@ Partial Public Class PlanEx_Main
         GlAnl_AnzBahnst_XAchse = 0
         For x = Glx_Low To Glx_High
 
-            x_hi = Gly_Low
+            Bahnst = 0
+            x_hi = Gly_High
             For y = Gly_Low To x_hi
                 If GlAnl_GleisSymbol(x, y) <> 255 And GlAnl_GleisSymbol(x, y) > 13 Then
                     Bahnst = Bahnst + 1
                 End If
             Next
+            If Bahnst > 0 Then GlAnl_AnzBahnst_XAchse = GlAnl_AnzBahnst_XAchse + 1
 
         Next
-        If Bahnst > GlAnl_AnzBahnst_XAchse Then GlAnl_AnzBahnst_XAchse = Bahnst
 
     End Sub                                                 '#############################################################
     Public Shared Sub P19_EditStatistik(ByRef MyForm As Form1_EditMain, ByVal P19_Symbol As Byte, ByVal P19_Ausricht As Byte)
@@ -645,6 +649,7 @@ Partial Public Class PlanEx_Main
                 For Posy = Blocky_Low To Blocky_High
 
                     Symbol = GlAnl_GleisSymbol(Posx, Posy)
+                    Ausr = GlAnl_Ausrichtung(Posx, Posy)
                     P17_LoeschenPlanQuadrat(MyForm)
                     P19_EditStatistik(MyForm, Symbol, Ausr)
 
