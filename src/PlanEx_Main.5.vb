@@ -75,6 +75,7 @@ Partial Public Class PlanEx_Main
 
         Dim Form2 As New Form2_EditNeu
         Form2.ShowDialog()
+        Form2.Dispose()
         ' The fields are filled a second time after Form2 with the values entered there, e.g.
         ' "4.5/30.0/360".
         P65_BlockParameterLesen(GlAnl_Winkel, GlAnl_Abstand, GlAnl_Radius, 1)
@@ -489,13 +490,14 @@ Partial Public Class PlanEx_Main
 
         Form6 = New Form6
 
-        Form6.TextBox1.Text = Blockx_Low.ToString("###")
-        Form6.TextBox2.Text = Blocky_Low.ToString("###")
-        Form6.TextBox3.Text = Blockx_High.ToString("###")
-        Form6.TextBox4.Text = Blocky_High.ToString("###")
-        Form6.TextBox5.Text = BloZix.ToString("###")
-        Form6.TextBox6.Text = BloZiy.ToString("###")
+        Form6.TextBox1.Text = Blockx_Low.ToString("##0")
+        Form6.TextBox2.Text = Blocky_Low.ToString("##0")
+        Form6.TextBox3.Text = Blockx_High.ToString("##0")
+        Form6.TextBox4.Text = Blocky_High.ToString("##0")
+        Form6.TextBox5.Text = BloZix.ToString("##0")
+        Form6.TextBox6.Text = BloZiy.ToString("##0")
         Form6.ShowDialog()
+        Form6.Dispose()
 
         'Blockmarken loeschen
 
@@ -557,6 +559,7 @@ Partial Public Class PlanEx_Main
                 ' Paints the base image over every occupied source cell before any symbol is drawn
                 ' at the target.
                 Graphic.DrawImage(GlSym_Grund(ZoomStufe), PixelPosx, PixelPosy)
+                Graphic.Dispose()
             End If
 
         Next
@@ -587,10 +590,11 @@ Partial Public Class PlanEx_Main
 
                 Graphic_Zielbild = System.Drawing.Graphics.FromImage(GlSym_Temp(ZoomStufe))
                 Graphic_Zielbild.DrawImage(GlSym_Bild(ZoomStufe, Symbol_Bildextrakt, 0), 0, 0)
+                Graphic_Zielbild.Dispose()
 
                 ' The picture is drawn in orientation Symbol_Ausrichtung, so P03 is called only
-                ' when the stored orientation differs.
-                If Not (Ausrichtung = Symbol_Ausrichtung) Then
+                ' when the stored orientation differs. Symbols 14 and up are never turned, as in P08.
+                If Symbol < 14 And Not (Ausrichtung = Symbol_Ausrichtung) Then
                     P03_SymbolDrehen(Symbol_Bildextrakt, Symbol_Ausrichtung, Ausrichtung, ZoomStufe)
                 End If
 
@@ -619,6 +623,7 @@ Partial Public Class PlanEx_Main
 
                 Graphic = System.Drawing.Graphics.FromImage(MyForm.PictureBox8.Image)
                 Graphic.DrawImage(GlSym_Temp(ZoomStufe), PixelPosx, PixelPosy)
+                Graphic.Dispose()
 
                 ' Only the last written cell is kept for undo; earlier cells of the block are
                 ' overwritten here.
@@ -650,6 +655,7 @@ Partial Public Class PlanEx_Main
 
                     Graphic = System.Drawing.Graphics.FromImage(MyForm.PictureBox8.Image)
                     Graphic.DrawImage(GlSym_Temp(ZoomStufe), PixelPosx, PixelPosy)
+                    Graphic.Dispose()
 
                     Symbol_Alt = GlAnl_GleisSymbol(Posx, Posy)
                     Ausrichtung_Alt = GlAnl_Ausrichtung(Posx, Posy)
@@ -773,12 +779,14 @@ MarkeLoeschen:
                 P03_SymbolDrehen(Symbol_Bildextrakt, Symbol_Ausrichtung, Ausrichtung, ZoomStufe)
             End If
         End If
+        Graphic_Zielbild.Dispose()
 
 
         'In Pic- Box Bild setzen
 
         Graphic = System.Drawing.Graphics.FromImage(MyForm.PictureBox8.Image)
         Graphic.DrawImage(GlSym_Temp(ZoomStufe), PixelPosx, PixelPosy)
+        Graphic.Dispose()
 
     End Sub
 
