@@ -49,6 +49,7 @@ Partial Public Class PlanEx_Main
                 End If
                 Temp_Gfx2 = Graphics.FromImage(GlSym_Temp(ZoomStufe))
                 Temp_Gfx2.DrawImage(GlSym_Bild(ZoomStufe, Temp_Symbol, 1), 0, 0)
+                Temp_Gfx2.Dispose()
                 ' Horizontal mirror swaps orientations 0 and 1, and 2 and 3; any value other than
                 ' 0, 1 or 2 ends up as 2.
                 Select Case GlTab_Ausrichtung(Temp_Index)
@@ -70,6 +71,7 @@ Partial Public Class PlanEx_Main
                 Temp_Y = Posy * GrPlanQua
                 Temp_Gfx = Graphics.FromImage(MyForm.PictureBox8.Image)
                 Temp_Gfx.DrawImage(GlSym_Temp(ZoomStufe), Temp_X, Temp_Y)
+                Temp_Gfx.Dispose()
                 ' P38 emptied the whole block and mirroring sends each cell to a different cell,
                 ' so the previous values kept here are always 255 and 0.
                 Symbol_Alt = GlAnl_GleisSymbol(Posx, Posy)
@@ -115,6 +117,7 @@ Partial Public Class PlanEx_Main
                 End If
                 Temp_Gfx2 = Graphics.FromImage(GlSym_Temp(ZoomStufe))
                 Temp_Gfx2.DrawImage(GlSym_Bild(ZoomStufe, Temp_Symbol, 1), 0, 0)
+                Temp_Gfx2.Dispose()
                 ' Vertical mirror swaps orientations 0 and 2, and 1 and 3; any value other than 0,
                 ' 1 or 2 ends up as 1.
                 Select Case GlTab_Ausrichtung(Temp_Index)
@@ -134,6 +137,7 @@ Partial Public Class PlanEx_Main
                 Temp_Y = Posy * GrPlanQua
                 Temp_Gfx = Graphics.FromImage(MyForm.PictureBox8.Image)
                 Temp_Gfx.DrawImage(GlSym_Temp(ZoomStufe), Temp_X, Temp_Y)
+                Temp_Gfx.Dispose()
                 ' As in P35, the kept previous values are always 255 and 0, because the block was
                 ' emptied first and each target cell is written once.
                 Symbol_Alt = GlAnl_GleisSymbol(Posx, Posy)
@@ -434,14 +438,21 @@ Nachher:
     ''' </summary>
     Public Shared Sub P43_GrundfarbenUebernehmen()
         Dim Temp_Gfx As Graphics
+        Dim Temp_Brush As SolidBrush
+        Temp_Brush = New SolidBrush(GrundFarbe)
         Temp_Gfx = Graphics.FromImage(GlSym_Grund(0))
-        Temp_Gfx.FillRectangle(New SolidBrush(GrundFarbe), New Rectangle(0, 0, 12, 12))
+        Temp_Gfx.FillRectangle(Temp_Brush, New Rectangle(0, 0, 12, 12))
+        Temp_Gfx.Dispose()
         Temp_Gfx = Graphics.FromImage(GlSym_Grund(1))
-        Temp_Gfx.FillRectangle(New SolidBrush(GrundFarbe), New Rectangle(0, 0, 17, 17))
+        Temp_Gfx.FillRectangle(Temp_Brush, New Rectangle(0, 0, 17, 17))
+        Temp_Gfx.Dispose()
         Temp_Gfx = Graphics.FromImage(GlSym_Grund(2))
-        Temp_Gfx.FillRectangle(New SolidBrush(GrundFarbe), New Rectangle(0, 0, 35, 35))
+        Temp_Gfx.FillRectangle(Temp_Brush, New Rectangle(0, 0, 35, 35))
+        Temp_Gfx.Dispose()
         Temp_Gfx = Graphics.FromImage(GlSym_Grund(3))
-        Temp_Gfx.FillRectangle(New SolidBrush(GrundFarbe), New Rectangle(0, 0, 51, 51))
+        Temp_Gfx.FillRectangle(Temp_Brush, New Rectangle(0, 0, 51, 51))
+        Temp_Gfx.Dispose()
+        Temp_Brush.Dispose()
         'Rasterfarbe feststellen
         If KonstRaster = True Then
             ' Colours 1 and 5 get the darker grey 128, all others 188.
@@ -456,28 +467,34 @@ Nachher:
             RasterFarbe = GrundFarbe
         End If
         'Rasterfarbe zeichnen
+        Temp_Brush = New SolidBrush(RasterFarbe)
         Temp_Gfx = Graphics.FromImage(GlSym_Grund(0))
         ' At 12 pixels: two pixels at each end of the bottom row 11 and one pixel at each end of
         ' the right column 11. Mark length grows with zoom: 2, 2, 4 and 8 pixels.
-        Temp_Gfx.FillRectangle(New SolidBrush(RasterFarbe), New Rectangle(0, 11, 2, 1))
-        Temp_Gfx.FillRectangle(New SolidBrush(RasterFarbe), New Rectangle(10, 11, 2, 1))
-        Temp_Gfx.FillRectangle(New SolidBrush(RasterFarbe), New Rectangle(11, 0, 1, 1))
-        Temp_Gfx.FillRectangle(New SolidBrush(RasterFarbe), New Rectangle(11, 10, 1, 1))
+        Temp_Gfx.FillRectangle(Temp_Brush, New Rectangle(0, 11, 2, 1))
+        Temp_Gfx.FillRectangle(Temp_Brush, New Rectangle(10, 11, 2, 1))
+        Temp_Gfx.FillRectangle(Temp_Brush, New Rectangle(11, 0, 1, 1))
+        Temp_Gfx.FillRectangle(Temp_Brush, New Rectangle(11, 10, 1, 1))
+        Temp_Gfx.Dispose()
         Temp_Gfx = Graphics.FromImage(GlSym_Grund(1))
-        Temp_Gfx.FillRectangle(New SolidBrush(RasterFarbe), New Rectangle(0, 16, 2, 1))
-        Temp_Gfx.FillRectangle(New SolidBrush(RasterFarbe), New Rectangle(15, 16, 2, 1))
-        Temp_Gfx.FillRectangle(New SolidBrush(RasterFarbe), New Rectangle(16, 0, 1, 1))
-        Temp_Gfx.FillRectangle(New SolidBrush(RasterFarbe), New Rectangle(16, 15, 1, 1))
+        Temp_Gfx.FillRectangle(Temp_Brush, New Rectangle(0, 16, 2, 1))
+        Temp_Gfx.FillRectangle(Temp_Brush, New Rectangle(15, 16, 2, 1))
+        Temp_Gfx.FillRectangle(Temp_Brush, New Rectangle(16, 0, 1, 1))
+        Temp_Gfx.FillRectangle(Temp_Brush, New Rectangle(16, 15, 1, 1))
+        Temp_Gfx.Dispose()
         Temp_Gfx = Graphics.FromImage(GlSym_Grund(2))
-        Temp_Gfx.FillRectangle(New SolidBrush(RasterFarbe), New Rectangle(0, 34, 4, 1))
-        Temp_Gfx.FillRectangle(New SolidBrush(RasterFarbe), New Rectangle(31, 34, 4, 1))
-        Temp_Gfx.FillRectangle(New SolidBrush(RasterFarbe), New Rectangle(34, 0, 1, 4))
-        Temp_Gfx.FillRectangle(New SolidBrush(RasterFarbe), New Rectangle(34, 31, 1, 4))
+        Temp_Gfx.FillRectangle(Temp_Brush, New Rectangle(0, 34, 4, 1))
+        Temp_Gfx.FillRectangle(Temp_Brush, New Rectangle(31, 34, 4, 1))
+        Temp_Gfx.FillRectangle(Temp_Brush, New Rectangle(34, 0, 1, 4))
+        Temp_Gfx.FillRectangle(Temp_Brush, New Rectangle(34, 31, 1, 4))
+        Temp_Gfx.Dispose()
         Temp_Gfx = Graphics.FromImage(GlSym_Grund(3))
-        Temp_Gfx.FillRectangle(New SolidBrush(RasterFarbe), New Rectangle(0, 50, 8, 1))
-        Temp_Gfx.FillRectangle(New SolidBrush(RasterFarbe), New Rectangle(43, 50, 8, 1))
-        Temp_Gfx.FillRectangle(New SolidBrush(RasterFarbe), New Rectangle(50, 0, 1, 8))
-        Temp_Gfx.FillRectangle(New SolidBrush(RasterFarbe), New Rectangle(50, 43, 1, 8))
+        Temp_Gfx.FillRectangle(Temp_Brush, New Rectangle(0, 50, 8, 1))
+        Temp_Gfx.FillRectangle(Temp_Brush, New Rectangle(43, 50, 8, 1))
+        Temp_Gfx.FillRectangle(Temp_Brush, New Rectangle(50, 0, 1, 8))
+        Temp_Gfx.FillRectangle(Temp_Brush, New Rectangle(50, 43, 1, 8))
+        Temp_Gfx.Dispose()
+        Temp_Brush.Dispose()
     End Sub
 #End Region
 
