@@ -36,6 +36,7 @@ SR:
         Dim ObjReader As IO.StreamReader
         ' OpenText throws when the file is missing, and KzFehler stays False on every path.
         ObjReader = IO.File.OpenText(SDirectory)
+        Try
         While ObjReader.Peek() > -1
             Dim MyString As String
             MyString = ObjReader.ReadLine()
@@ -190,7 +191,9 @@ SR:
                     End If
             End Select
         End While
-        ObjReader.Close()
+        Finally
+            ObjReader.Close()
+        End Try
 
         ' In test mode the frame file is not copied. Otherwise it overwrites any existing copy in
         ' the target folder.
@@ -353,6 +356,7 @@ SR:
 
         Dim ObjReader As IO.StreamReader
         ObjReader = IO.File.OpenText(SDirectory)
+        Try
         While ObjReader.Peek() > -1
             MyString = ObjReader.ReadLine()
             ' Lines starting with "-" are skipped. Every other line must reach column 132, because
@@ -453,7 +457,9 @@ SR:
 
             End If
         End While
-        ObjReader.Close()
+        Finally
+            ObjReader.Close()
+        End Try
 
     End Sub
 
