@@ -73,7 +73,7 @@ Partial Public Class PlanEx_Main
         Next x
 
         ' From here on, x is the next free slot in the three IX lists. Every reported error writes
-        ' all three lists at x and then moves it up by one.
+        ' all three lists at x and then moves it up by one, but never past the last slot 100.
         x = 0
 
         '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
@@ -262,28 +262,28 @@ Partial Public Class PlanEx_Main
                         IX_Fehler(x) = 2
                         IX_Koo_X(x) = GlAnl_EndGleiseWest(y)
                         IX_Koo_Y(x) = y
-                        x = x + 1
+                        If x < 100 Then x = x + 1
                         KzSaveStop = True
                     End If
                 Else
                     If GlAnl_Ausrichtung(GlAnl_EndGleiseWest(y), y) = 0 Or GlAnl_Ausrichtung(GlAnl_EndGleiseWest(y), y) = 3 Then
-                        If GlAnl_GleisSymbol(GlAnl_EndGleiseWest(y) + 1, y - 1) = 255 Then
+                        If y > 0 AndAlso GlAnl_GleisSymbol(GlAnl_EndGleiseWest(y) + 1, y - 1) = 255 Then
                             '   dann ist das End-Gleis-Symbol nicht angeschlossen
                             GlAnl_FehlerNr(GlAnl_EndGleiseWest(y), y) = 2
                             IX_Fehler(x) = 2
                             IX_Koo_X(x) = GlAnl_EndGleiseWest(y)
                             IX_Koo_Y(x) = y
-                            x = x + 1
+                            If x < 100 Then x = x + 1
                             KzSaveStop = True
                         End If
                     Else
-                        If GlAnl_GleisSymbol(GlAnl_EndGleiseWest(y) + 1, y + 1) = 255 Then
+                        If y < 100 AndAlso GlAnl_GleisSymbol(GlAnl_EndGleiseWest(y) + 1, y + 1) = 255 Then
                             '   dann ist das End-Gleis-Symbol nicht angeschlossen
                             GlAnl_FehlerNr(GlAnl_EndGleiseWest(y), y) = 2
                             IX_Fehler(x) = 2
                             IX_Koo_X(x) = GlAnl_EndGleiseWest(y)
                             IX_Koo_Y(x) = y
-                            x = x + 1
+                            If x < 100 Then x = x + 1
                             KzSaveStop = True
                         End If
                     End If
@@ -306,28 +306,28 @@ Partial Public Class PlanEx_Main
                             IX_Fehler(x) = 3
                             IX_Koo_X(x) = GlAnl_EndGleiseOst(y)
                             IX_Koo_Y(x) = y
-                            x = x + 1
+                            If x < 100 Then x = x + 1
                             KzSaveStop = True
                         End If
                     Else
                         If GlAnl_Ausrichtung(GlAnl_EndGleiseOst(y), y) = 0 Or GlAnl_Ausrichtung(GlAnl_EndGleiseOst(y), y) = 3 Then
-                            If GlAnl_GleisSymbol(GlAnl_EndGleiseOst(y) - 1, y + 1) = 255 Then
+                            If y < 100 AndAlso GlAnl_GleisSymbol(GlAnl_EndGleiseOst(y) - 1, y + 1) = 255 Then
                                 '   dann ist das End-Gleis-Symbol nicht angeschlossen
-                                GlAnl_FehlerNr(GlAnl_EndGleiseOst(y), y) = 2
+                                GlAnl_FehlerNr(GlAnl_EndGleiseOst(y), y) = 3
                                 IX_Fehler(x) = 3
                                 IX_Koo_X(x) = GlAnl_EndGleiseOst(y)
                                 IX_Koo_Y(x) = y
-                                x = x + 1
+                                If x < 100 Then x = x + 1
                                 KzSaveStop = True
                             End If
                         Else
-                            If GlAnl_GleisSymbol(GlAnl_EndGleiseOst(y) - 1, y - 1) = 255 Then
+                            If y > 0 AndAlso GlAnl_GleisSymbol(GlAnl_EndGleiseOst(y) - 1, y - 1) = 255 Then
                                 '   dann ist das End-Gleis-Symbol nicht angeschlossen
-                                GlAnl_FehlerNr(GlAnl_EndGleiseOst(y), y) = 2
+                                GlAnl_FehlerNr(GlAnl_EndGleiseOst(y), y) = 3
                                 IX_Fehler(x) = 3
                                 IX_Koo_X(x) = GlAnl_EndGleiseOst(y)
                                 IX_Koo_Y(x) = y
-                                x = x + 1
+                                If x < 100 Then x = x + 1
                                 KzSaveStop = True
                             End If
                         End If
@@ -366,7 +366,7 @@ Partial Public Class PlanEx_Main
                             IX_Fehler(x) = 1
                             IX_Koo_X(x) = CByte(i)
                             IX_Koo_Y(x) = y
-                            x = x + 1
+                            If x < 100 Then x = x + 1
                             KzSaveStop = True
                         End If
                     End If
@@ -378,7 +378,7 @@ Partial Public Class PlanEx_Main
                             IX_Fehler(x) = 1
                             IX_Koo_X(x) = CByte(i)
                             IX_Koo_Y(x) = y
-                            x = x + 1
+                            If x < 100 Then x = x + 1
                             KzSaveStop = True
                         End If
                     End If
@@ -390,7 +390,7 @@ Partial Public Class PlanEx_Main
                             IX_Fehler(x) = 1
                             IX_Koo_X(x) = CByte(i)
                             IX_Koo_Y(x) = y
-                            x = x + 1
+                            If x < 100 Then x = x + 1
                             KzSaveStop = True
                         End If
                     End If
@@ -414,7 +414,7 @@ Partial Public Class PlanEx_Main
                     IX_Fehler(x) = 4
                     IX_Koo_X(x) = CByte(i)
                     IX_Koo_Y(x) = 0
-                    x = x + 1
+                    If x < 100 Then x = x + 1
                     KzSaveStop = True
                 Else
                 End If
@@ -435,7 +435,7 @@ Partial Public Class PlanEx_Main
                     IX_Fehler(x) = 5
                     IX_Koo_X(x) = CByte(i)
                     IX_Koo_Y(x) = 100
-                    x = x + 1
+                    If x < 100 Then x = x + 1
                     KzSaveStop = True
                 Else
                 End If
@@ -457,7 +457,7 @@ Partial Public Class PlanEx_Main
                     IX_Fehler(x) = 6
                     IX_Koo_X(x) = 0
                     IX_Koo_Y(x) = y
-                    x = x + 1
+                    If x < 100 Then x = x + 1
                     KzSaveStop = True
                 Else
                 End If
@@ -479,7 +479,7 @@ Partial Public Class PlanEx_Main
                     IX_Fehler(x) = 7
                     IX_Koo_X(x) = 100
                     IX_Koo_Y(x) = y
-                    x = x + 1
+                    If x < 100 Then x = x + 1
                     KzSaveStop = True
                 Else
                 End If
@@ -565,7 +565,7 @@ Partial Public Class PlanEx_Main
                         IX_Fehler(x) = 8
                         IX_Koo_X(x) = CByte(i)
                         IX_Koo_Y(x) = y
-                        x = x + 1
+                        If x < 100 Then x = x + 1
                         KzSaveStop = True
 
                     Else
@@ -587,7 +587,7 @@ Partial Public Class PlanEx_Main
                 ' Any other orientation needs one of them at (i+1, y).
                 If GlAnl_GleisSymbol(i, y) = 3 Then
                     If GlAnl_Ausrichtung(i, y) = 0 Or GlAnl_Ausrichtung(i, y) = 1 Then           ' nördlich
-                        If GlAnl_GleisSymbol(i - 1, y) = 0 Or GlAnl_GleisSymbol(i - 1, y) = 12 Or GlAnl_GleisSymbol(i - 1, y) = 14 Then
+                        If i > 0 AndAlso (GlAnl_GleisSymbol(i - 1, y) = 0 Or GlAnl_GleisSymbol(i - 1, y) = 12 Or GlAnl_GleisSymbol(i - 1, y) = 14) Then
                             ' alles OK
                             const3001 = 0
                         Else
@@ -596,12 +596,12 @@ Partial Public Class PlanEx_Main
                             IX_Fehler(x) = 9
                             IX_Koo_X(x) = CByte(i)
                             IX_Koo_Y(x) = y
-                            x = x + 1
+                            If x < 100 Then x = x + 1
                             KzSaveStop = True
 
                         End If
                     Else        ' sind also südlich
-                        If GlAnl_GleisSymbol(i + 1, y) = 0 Or GlAnl_GleisSymbol(i + 1, y) = 12 Or GlAnl_GleisSymbol(i + 1, y) = 14 Then
+                        If i < 100 AndAlso (GlAnl_GleisSymbol(i + 1, y) = 0 Or GlAnl_GleisSymbol(i + 1, y) = 12 Or GlAnl_GleisSymbol(i + 1, y) = 14) Then
                             ' alles OK
                             const3001 = 0
                         Else
@@ -610,7 +610,7 @@ Partial Public Class PlanEx_Main
                             IX_Fehler(x) = 9
                             IX_Koo_X(x) = CByte(i)
                             IX_Koo_Y(x) = y
-                            x = x + 1
+                            If x < 100 Then x = x + 1
                             KzSaveStop = True
 
                         End If
@@ -638,7 +638,7 @@ Partial Public Class PlanEx_Main
                         IX_Fehler(x) = 10
                         IX_Koo_X(x) = CByte(i)
                         IX_Koo_Y(x) = y
-                        x = x + 1
+                        If x < 100 Then x = x + 1
                         KzSaveStop = True
 
                     End If
@@ -659,11 +659,11 @@ Partial Public Class PlanEx_Main
                     ' 100 grid. Such a cell is reported as error 11 at once instead.
                     If i < 2 Or i > 98 Then
                         'es ist ein Nachbarsymbol im Grenzland, welches diese Funktion als Boolean unwirksam macht
-                        GlAnl_FehlerNr(i, y) = 10
+                        GlAnl_FehlerNr(i, y) = 11
                         IX_Fehler(x) = 11
                         IX_Koo_X(x) = CByte(i)
                         IX_Koo_Y(x) = y
-                        x = x + 1
+                        If x < 100 Then x = x + 1
                         KzSaveStop = True
                         ' This jump leaves both loops and goes straight to the display part. After
                         ' the first error 11, no further cell is checked in this step.
@@ -676,11 +676,11 @@ Partial Public Class PlanEx_Main
                         Or GlAnl_GleisSymbol(i - 1, y) = 12 Or GlAnl_GleisSymbol(i + 1, y) = 12 Then
 
                         'es ist ein Nachbarsymbol im Grenzland, welches diese Funktion als Boolean unwirksam macht
-                        GlAnl_FehlerNr(i, y) = 10
+                        GlAnl_FehlerNr(i, y) = 11
                         IX_Fehler(x) = 11
                         IX_Koo_X(x) = CByte(i)
                         IX_Koo_Y(x) = y
-                        x = x + 1
+                        If x < 100 Then x = x + 1
                         KzSaveStop = True
                         GoTo if1
                     End If
@@ -692,7 +692,7 @@ Partial Public Class PlanEx_Main
                             IX_Fehler(x) = 11
                             IX_Koo_X(x) = CByte(i)
                             IX_Koo_Y(x) = y
-                            x = x + 1
+                            If x < 100 Then x = x + 1
                             KzSaveStop = True
                             GoTo if1
                         End If
@@ -703,7 +703,7 @@ Partial Public Class PlanEx_Main
                             IX_Fehler(x) = 11
                             IX_Koo_X(x) = CByte(i)
                             IX_Koo_Y(x) = y
-                            x = x + 1
+                            If x < 100 Then x = x + 1
                             KzSaveStop = True
                             GoTo if1
                         End If
@@ -791,6 +791,7 @@ if1:
             FehlerFenster.TextBox1.Text = "H-C01-P5201"
             ' ShowDialog is modal, so the method does not return until the error window is closed.
             FehlerFenster.ShowDialog()
+            FehlerFenster.Dispose()
 
         End If
 
