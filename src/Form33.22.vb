@@ -258,7 +258,7 @@ Partial Public Class Form33
 
     ''' <summary>
     ''' Looks up the GBS route with this start and target and switches its Anmeldeweiche from the
-    ''' contact track at (x, y). All entries from 0 to GBS_WeiStra_Ind inclusive are checked, and if
+    ''' contact track at (x, y). The stored entries below GBS_WeiStra_Ind are checked, and if
     ''' several match, the last one wins.
     ''' </summary>
     Private Sub P7080A_AnmeldeWeicheSchalten(ByVal x As Byte, ByVal y As Byte, ByVal StartGleis As Short, ByVal ZielGleis As Short)
@@ -273,7 +273,7 @@ Partial Public Class Form33
         '----------------------------------------------------------------------------------------
         Dim z As Short
         KOGleisNr = SteuStreck_WSGleisNr(x, y)
-        For z = 0 To GBS_WeiStra_Ind
+        For z = 0 To GBS_WeiStra_Ind - 1
             If GBS_WeiStra_Start(z) = StartGleis And GBS_WeiStra_Ziel(z) = ZielGleis Then
                 WSGleisNr = SteuStreck_WSGleisNr(GBS_WeiStra_AnmWeich_X(z), GBS_WeiStra_AnmWeich_Y(z))
                 WSWeicheNr = SteuStreck_WSWeicheNr(GBS_WeiStra_AnmWeich_X(z), GBS_WeiStra_AnmWeich_Y(z))
