@@ -175,12 +175,14 @@ Partial Public Class Form8_DienstPlan
         ' ShowDialog is modal, so the detail view is rebuilt only after Form30 has closed.
         Dim F30 As New Form30
         F30.ShowDialog()                            'Hier nur öffnen und schließen
+        F30.Dispose()
         P18_DetailAnzeigeVorbereiten()              'DetailBauart der Anlage vorbekQndig machen
         P19_DetailsAnzeigen()                       'Detailansicht erstellen
     End Sub
     Private Sub GrunddatenDerAnlageÄndernToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GrunddatenDerAnlageÄndernToolStripMenuItem.Click
         Dim F4 As New Form4
         F4.ShowDialog()
+        F4.Dispose()
         ' The load group is enabled here when BauAuspraegung is 2 or KzGruDaAend is False after
         ' Form4 closes. Otherwise it is disabled.
         If BauAuspraegung = 2 Or KzGruDaAend = False Then
@@ -205,6 +207,7 @@ Partial Public Class Form8_DienstPlan
     Private Sub GleisParameterBerechnenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GleisParameterBerechnenToolStripMenuItem.Click
         Dim F23 As New Form23
         F23.ShowDialog()
+        F23.Dispose()
     End Sub
     Private Sub SteuerStreckenAnzeigenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SteuerStreckenAnzeigenToolStripMenuItem.Click
         If KzSteuerstrAnzeige = False Then                    'Wenn keine Anlage eingelesen: Fehler-Beep
@@ -213,6 +216,7 @@ Partial Public Class Form8_DienstPlan
         End If
         Dim F34 As New Form34
         F34.ShowDialog()                            'Hier nur öffnen und schließen
+        F34.Dispose()
     End Sub
     Private Sub DienstplanZeileVerschiebenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DienstplanZeileVerschiebenToolStripMenuItem.Click
         P96_DienstplanZeileVerschieben()
@@ -227,6 +231,7 @@ Partial Public Class Form8_DienstPlan
         End If
         Dim F36 As New Form36
         F36.ShowDialog()                            'Hier nur öffnen und schließen
+        F36.Dispose()
     End Sub
     Private Sub GBSWeichenstraßenAusschließenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GBSWeichenstraßenAusschließenToolStripMenuItem.Click
         If KzGBSWeiStrAus = False Then                  'Wenn keine Anlage eingelesen: Fehler-Beep
@@ -310,6 +315,7 @@ Partial Public Class Form8_DienstPlan
     Private Sub InfoToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles InfoToolStripMenuItem.Click
         Dim F22 As New Form22
         F22.ShowDialog()
+        F22.Dispose()
     End Sub
     Private Sub GBSHandbuchToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GBSHandbuchToolStripMenuItem.Click
         If System.IO.File.Exists(Pfad_PDF) = True Then
