@@ -30,8 +30,8 @@ Partial Public Class PlanEx_Main
         ' e.g. "C:\D\Anlagen_20\Pumpe1.dat" gives "Pumpe1".
         For i = 1 To Len(GlAnl_PfadName) - 1
             If Mid$(GlAnl_PfadName, i, 11) = "Anlagen_20\" Then
-                ' Fixed buffer of 50 blanks, filled in place by Mid$; RTrim removes the unused
-                ' padding afterwards.
+                ' Buffer of 50 blanks, lengthened for a longer name and filled in place by Mid$;
+                ' RTrim removes the unused padding afterwards.
                 AnlagenName = "                                                  "
 
                 ' Copying stops at the first "." after the folder; the last character of the path
@@ -42,6 +42,7 @@ Partial Public Class PlanEx_Main
                         Exit For
                     End If
 
+                    If y > Len(AnlagenName) Then AnlagenName = AnlagenName & " "
                     Mid$(AnlagenName, y, 1) = Mid$(GlAnl_PfadName, j, 1)
                     y = y + 1
                 Next
