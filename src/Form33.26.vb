@@ -26,6 +26,7 @@ Partial Public Class Form33
         ' Append mode puts these lines after whatever the file already holds, and creates the file
         ' if it does not exist.
         Dim w As Object = New StreamWriter(fs)
+        Try
         Dim Txt, Pos1Schrift, Pos2Schrift As String
         Dim TxtPos As Short
         '----- GBS
@@ -92,7 +93,9 @@ Partial Public Class Form33
         Mid$(Txt, 10, 4) = SteuStreck_WSGleisNr(AdrSchaltAuto_X, AdrSchaltAuto_Y).ToString("0000")
         w.WriteLine(Txt)
         '----- Schluss:
-        w.Close()
+        Finally
+            w.Close()
+        End Try
         PlanEx_Main.KzVeraendert = False
     End Sub
 

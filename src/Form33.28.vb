@@ -453,6 +453,7 @@ ExitSub:
         ' Records are appended after the existing content of the layout file.
         Dim fs As New System.IO.FileStream(PlanEx_Main.GlAnl_PfadName, IO.FileMode.Append)
         Dim SR As Object = New System.IO.StreamWriter(fs)
+        Try
         Dim Satz As String
         Dim Signaladresse As Short
         Dim SignalTab(3) As Byte
@@ -510,7 +511,9 @@ ExitSub:
             Next g
         Next y
 
-        SR.Close()
+        Finally
+            SR.Close()
+        End Try
 
     End Sub
 	

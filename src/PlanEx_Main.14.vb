@@ -17,6 +17,7 @@ Partial Public Class PlanEx_Main
         ' Declared As Object, so WriteLine is bound at run time under Option Strict Off. Closing
         ' this writer also closes fs.
         Dim sr As Object = New System.IO.StreamWriter(fs)
+        Try
 
         Dim Zeile As String
         Dim DiPla_Zeile As String = "StartGleis"
@@ -457,7 +458,9 @@ Partial Public Class PlanEx_Main
         End If
 
         ' Close flushes buffered lines; until then the file may be incomplete on disk.
-        sr.Close()
+        Finally
+            sr.Close()
+        End Try
 
         ' The save report is raised only after the file has been closed.
         If KzMeldung = True Then
