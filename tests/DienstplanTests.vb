@@ -260,8 +260,33 @@ Public Class DienstplanTests
             Assert.Equal("TcKopie", GlAnl_Name)
             Assert.Equal("TcKopie", Di.GroupBox5.Text)
             Assert.Contains("Name=TcKopie", File.ReadAllText(Pfad_PlanEx & "Anlagen_20\TcKopie.plx"))
+
+            ' ein Name über 50 Zeichen wird ganz übernommen
+            Dim Lang = "TcKopie" & New String("x"c, 50)
+            Dim Ausserhalb = Path.Combine(Path.GetTempPath(), "TcAusserhalb.plx")
+            Antworte("DialogForm", Sub(f)
+                                       For Each c As ComboBox In Alle(Of ComboBox)(f)
+                                           If c.Text.StartsWith("TcKopie") Then c.Text = Lang & ".plx"
+                                       Next
+                                       Knopf(f, "Save")
+                                   End Sub)
+            Melden(Sub() Di.PlanExAnlageSpeichernUnterToolStripMenuItem.PerformClick(), "OK")
+            Assert.Equal(Lang, GlAnl_Name)
+            Assert.True(File.Exists(Pfad_PlanEx & "Anlagen_20\" & Lang & ".plx"))
+
+            ' außerhalb von Anlagen_20 wird nach der Meldung nichts gespeichert
+            File.Delete(Pfad_PlanEx & "Anlagen_20\" & Lang & ".plx")
+            Antworte("DialogForm", Sub(f)
+                                       For Each c As ComboBox In Alle(Of ComboBox)(f)
+                                           If c.Text.StartsWith("TcKopie") Then c.Text = Ausserhalb
+                                       Next
+                                       Knopf(f, "Save")
+                                   End Sub)
+            Assert.Equal({"A-F08-P2200"}, Melden(Sub() Di.PlanExAnlageSpeichernUnterToolStripMenuItem.PerformClick(), "OK"))
+            Assert.False(File.Exists(Pfad_PlanEx & "Anlagen_20\" & Lang & ".plx"))
+            Assert.False(File.Exists(Ausserhalb))
         Finally
-            Schliessen(Di, "TcUnter", "TcKopie")
+            Schliessen(Di, "TcUnter", "TcKopie", "TcKopie" & New String("x"c, 50))
         End Try
     End Sub
 

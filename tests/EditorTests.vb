@@ -338,6 +338,11 @@ Public Class EditorTests
             Assert.Equal(3, GlAnl_FehlerNr(5, 5))   ' zuletzt: östliches Ende offen
             Assert.False(File.Exists(Datei("Offen")))
             Assert.True(KzVeraendert)
+            ' ein offenes Diagonalgleis in der obersten Zeile wird ebenso gemeldet
+            Setzen(f, f.Button3, 8, 0)
+            f.PlanExAnlageSpeichernToolStripMenuItem.PerformClick()
+            Assert.Equal({"H-C01-P5201", "H-C01-P5201"}, Codes.ToArray())
+            Assert.False(File.Exists(Datei("Offen")))
         Finally
             Schliessen(f, "Offen")
         End Try

@@ -141,6 +141,18 @@ Public Class ExportTests
             Assert.True(GBS_Gewuenscht)
             Dim g = Blockdatei("Track_objects_waterway\TcGBS\TcGBS_GBS.bl9")
             Assert.Equal(961236034, BitConverter.ToInt32(g, 0))
+            Assert.Equal(20 + BitConverter.ToInt32(g, 16) * 148, g.Length)
+            ' jede Verknüpfung (Anfang: Wert 25/26, Ende: 28/29) trägt die Signatur (Wert 23) des Gleises mit dieser ID (Wert 24)
+            Dim Signatur As New Dictionary(Of Integer, Integer)
+            For r = 20 To g.Length - 148 Step 148
+                Signatur(BitConverter.ToInt32(g, r + 24 * 4)) = BitConverter.ToInt32(g, r + 23 * 4)
+            Next
+            For r = 20 To g.Length - 148 Step 148
+                For Each k In {25, 28}
+                    Dim Id = BitConverter.ToInt32(g, r + (k + 1) * 4)
+                    If Signatur.ContainsKey(Id) Then Assert.Equal(Signatur(Id), BitConverter.ToInt32(g, r + k * 4))
+                Next
+            Next
 
             Dim Strassen As Integer = -1
             Antworte("Form36", Sub(f)
