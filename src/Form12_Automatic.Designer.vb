@@ -469,5 +469,4 @@ Partial Class Form12_Automatic
 
     End Sub
 
-    Friend WithEvents DarkTrainToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
 End Class

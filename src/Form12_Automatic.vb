@@ -33,7 +33,7 @@ Partial Public Class Form12_Automatic
     Friend WithEvents GroupBox7 As System.Windows.Forms.GroupBox
     Friend WithEvents KontakteErmittelnToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Button8 As System.Windows.Forms.Button
-    Friend WithEvents ZalbeLioToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DarkTrainToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents EEPShopToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents LorvivansHomePageToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents InfoZuDenAnmeldeKontaktenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
