@@ -10,7 +10,7 @@ Partial Public Class Form33
     '******************************************************************************
     Private Sub P11_KorrFolgeEnd(ByRef s As Byte, ByRef r As Byte, ByRef l As Byte, ByRef ans_s As Byte, ByRef ans_r As Byte, ByRef ap As Byte, ByRef KorrFolgeEnd As Byte)
 
-        Dim Ri_Soll, Ri_Ist As Char, Solena As Byte
+        Dim Ri_Soll, Ri_Ist As Char, GleisNr As Byte
 
         ' Default 1 means the direction lies match. It stays 1 when the follow endpoint is a
         ' connection point.
@@ -41,8 +41,8 @@ Partial Public Class Form33
             Else
                 ' The third index for the follow endpoint comes from GlNrTab, not from the l
                 ' passed in.
-                Solena = GlNrTab(ans_s, ans_r, ap)
-                If GBlock_KzWinkel(ans_s, ans_r, Solena) = 0 Or GBlock_KzWinkel(ans_s, ans_r, Solena) = 2 Or GBlock_KzWinkel(ans_s, ans_r, Solena) = 3 Then
+                GleisNr = GlNrTab(ans_s, ans_r, ap)
+                If GBlock_KzWinkel(ans_s, ans_r, GleisNr) = 0 Or GBlock_KzWinkel(ans_s, ans_r, GleisNr) = 2 Or GBlock_KzWinkel(ans_s, ans_r, GleisNr) = 3 Then
                     Ri_Ist = "O"
                 Else
                     Ri_Ist = "W"
@@ -126,7 +126,7 @@ Partial Public Class Form33
         Dim Zaehler_Kno As Byte
         Dim Zaehler_Weg As Short
         Dim IndexWegZiele As Byte
-        Dim Solena As Byte
+        Dim Zaehler_3 As Byte
         Dim KzRelevant As Boolean
         Dim KzBenutzt As Boolean
         Dim Soll_Knoten As Short
@@ -181,7 +181,7 @@ Partial Public Class Form33
                     Nri_IndBlo = GlAnl_GleisSymbol(Nri_s, Nri_r)
                     ap = GlAnl_Ausrichtung(Nri_s, Nri_r)
                     Nri_Knoten = GlAnl_Knoten(Nri_s, Nri_r)
-                    ' The node string is four 3-character fields, one per Solena 0 to 3. Twelve
+                    ' The node string is four 3-character fields, one per Zaehler_3 0 to 3. Twelve
                     ' dashes means no field is set, so the step is skipped.
                     If Nri_Knoten <> "------------" Then
 
@@ -255,15 +255,15 @@ Partial Public Class Form33
                         'M : Wenn Knoten für Teilsystem relevant ist ...
                         '***********************************************
                         If KzRelevant = True Then
-                            For Solena = 0 To 3
+                            For Zaehler_3 = 0 To 3
 
                                 ' Reset so that a number from an earlier field is not stored again
                                 ' when P22B finds none for this field.
                                 Soll_Knoten = 0
 
-                                If Mid$(Nri_Knoten, 1 + (Solena * 3), 3) <> "---" Then
+                                If Mid$(Nri_Knoten, 1 + (Zaehler_3 * 3), 3) <> "---" Then
 
-                                    Call P22B_KnotenNummerFeststellen(Solena, Funktion, Nri_Knoten, KzTeilweg, IndexKno_Ind, Soll_Knoten)
+                                    Call P22B_KnotenNummerFeststellen(Zaehler_3, Funktion, Nri_Knoten, KzTeilweg, IndexKno_Ind, Soll_Knoten)
 
                                     If Soll_Knoten <> 0 Then
 
@@ -284,7 +284,7 @@ Partial Public Class Form33
 
                                 End If
 
-                            Next Solena
+                            Next Zaehler_3
 
                         End If
 
@@ -433,13 +433,13 @@ Partial Public Class Form33
                             'M : Wenn Knoten für Teilsystem relevant ist ...
                             '***********************************************
                             If KzRelevant = True Then
-                                For Solena = 0 To 3
+                                For Zaehler_3 = 0 To 3
 
                                     Soll_Knoten = 0
 
-                                    If Mid$(Nri_Knoten, 1 + (Solena * 3), 3) <> "---" Then
+                                    If Mid$(Nri_Knoten, 1 + (Zaehler_3 * 3), 3) <> "---" Then
 
-                                        Call P22B_KnotenNummerFeststellen(Solena, Funktion, Nri_Knoten, KzTeilweg, IndexKno_Ind, Soll_Knoten)
+                                        Call P22B_KnotenNummerFeststellen(Zaehler_3, Funktion, Nri_Knoten, KzTeilweg, IndexKno_Ind, Soll_Knoten)
 
                                         If Soll_Knoten <> 0 Then
 
@@ -476,7 +476,7 @@ Partial Public Class Form33
                                         End If
 
                                     End If
-                                Next Solena
+                                Next Zaehler_3
                             End If
 
                         End If
@@ -530,25 +530,25 @@ Partial Public Class Form33
 
                         If DiPla_KonfliktKnoWeg1(IndexWegZiele, Zaehler_ZG, Zaehler_Kno) <> 0 Then
 
-                            Solena = 0
+                            Zaehler_3 = 0
                             Do
 
                                 ' With a second way, only nodes found in both ways move, and both
                                 ' slots are cleared. Only the first match in Weg2 is taken, so a
                                 ' duplicate stays behind in Weg2.
-                                If DiPla_KonfliktKnoWeg2(IndexWegZiele, Zaehler_ZG, Solena) = DiPla_KonfliktKnoWeg1(IndexWegZiele, Zaehler_ZG, Zaehler_Kno) Then
+                                If DiPla_KonfliktKnoWeg2(IndexWegZiele, Zaehler_ZG, Zaehler_3) = DiPla_KonfliktKnoWeg1(IndexWegZiele, Zaehler_ZG, Zaehler_Kno) Then
 
                                     DiPla_KonfliktKnoten(IndexWegZiele, Zaehler_ZG, PlanEx_Main.DiPla_IndKnoten) = DiPla_KonfliktKnoWeg1(IndexWegZiele, Zaehler_ZG, Zaehler_Kno)
                                     Call P3201_DiPla_NaechstenIndKnotenEinstellen()
                                     DiPla_KonfliktKnoWeg1(IndexWegZiele, Zaehler_ZG, Zaehler_Kno) = 0
-                                    DiPla_KonfliktKnoWeg2(IndexWegZiele, Zaehler_ZG, Solena) = 0
+                                    DiPla_KonfliktKnoWeg2(IndexWegZiele, Zaehler_ZG, Zaehler_3) = 0
                                     Exit Do
 
                                 End If
 
-                                Solena = Solena + 1
+                                Zaehler_3 = Zaehler_3 + 1
 
-                            Loop While Solena <= PlanEx_Main.DiPla_DimKnoWeg2
+                            Loop While Zaehler_3 <= PlanEx_Main.DiPla_DimKnoWeg2
 
                         End If
 

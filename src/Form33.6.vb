@@ -92,35 +92,35 @@ Partial Public Class Form33
 	Private Sub P22E_PruefenObKnotenInDienstplanBenutzt(ByVal k As Short, ByRef KzKnotenBenutzt As Boolean)
 		
 		'entsprechender Knoten ist bereits als Haltepunkt definiert
-		Dim DiPla_Rangierfahrt, j, m As Byte
+		Dim Zeile, j, m As Byte
 		
 		KzKnotenBenutzt = False
-		For DiPla_Rangierfahrt = 0 To (DiPla_Index - 1)
+		For Zeile = 0 To (DiPla_Index - 1)
 			For j = 0 To 7
 				' The value 255 ends this move's target tracks, so later slots are skipped.
-				If DiPla_ZielGleise(DiPla_Rangierfahrt, j) = 255 Then
+				If DiPla_ZielGleise(Zeile, j) = 255 Then
 					Exit For
 				End If
 				For m = 0 To DiPla_DimKnoten
-					If DiPla_KonfliktKnoten(DiPla_Rangierfahrt, j, m) = k Then
+					If DiPla_KonfliktKnoten(Zeile, j, m) = k Then
 						KzKnotenBenutzt = True
 						Exit Sub
 					End If
 				Next m
 				For m = 0 To DiPla_DimKnoWeg1
-					If DiPla_KonfliktKnoWeg1(DiPla_Rangierfahrt, j, m) = k Then
+					If DiPla_KonfliktKnoWeg1(Zeile, j, m) = k Then
 						KzKnotenBenutzt = True
 						Exit Sub
 					End If
 				Next m
 				For m = 0 To DiPla_DimKnoWeg2
-					If DiPla_KonfliktKnoWeg2(DiPla_Rangierfahrt, j, m) = k Then
+					If DiPla_KonfliktKnoWeg2(Zeile, j, m) = k Then
 						KzKnotenBenutzt = True
 						Exit Sub
 					End If
 				Next m
 			Next j
-		Next DiPla_Rangierfahrt
+		Next Zeile
 		
 	End Sub
 End Class
