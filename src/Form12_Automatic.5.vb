@@ -58,7 +58,7 @@ Partial Public Class Form12_Automatic
     Private Sub P30_NeueEEPAnlageAufbauen(ByRef DSN As String)
 
         Dim GlAnlNew As String = ""
-        Dim Space As New System.Text.UTF8Encoding
+        Dim enc As New System.Text.UTF8Encoding
 
         ' Although these are Static, they are reset below, so no state carries over between calls.
         Static KzOff, KzGleisAbschn, KzKollektor As Boolean
@@ -117,7 +117,7 @@ Partial Public Class Form12_Automatic
         ' With no resolver, external DTDs and entities are not fetched while reading.
         xmlread.XmlResolver = Nothing
         ' A UTF8Encoding made with the plain constructor writes no byte order mark.
-        xmlwrite = New XmlTextWriter(GlAnlNew, Space)
+        xmlwrite = New XmlTextWriter(GlAnlNew, enc)
 
         '----------------------------------------------------------------------
         'Einlesen EEP-Gleisabschnitts-Definition
