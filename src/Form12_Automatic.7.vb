@@ -16,8 +16,7 @@ Partial Public Class Form12_Automatic
         Dim j As Byte
         Dim k As Short
         Dim s, StrArg As String
-        Dim UKippJ As Byte 'Melder-Kontakt-Parameter-Index
-        Dim Delay As Single
+        Dim MelParmInd As Byte 'Melder-Kontakt-Parameter-Index
         Const UKZaehl As Single = 100
 
         '----- Parametrierung der Melder-Kontakte (Namen und Werte): -----
@@ -65,16 +64,16 @@ Partial Public Class Form12_Automatic
         P54_Plx_KontIndErhoehen()
 
         'Parameter Melder-Kontakt:
-        For UKippJ = 0 To 6
+        For MelParmInd = 0 To 6
 
             'Kontaktliste (Plx_Kontakte) aus Parameter-Namen und Parameter-Werten (EEP-Sprache) aufstellen:
-            Plx_Kontakte(Plx_KontInd) = MelParmName(UKippJ)
+            Plx_Kontakte(Plx_KontInd) = MelParmName(MelParmInd)
             ' Entry 4 is not set in this sub, so it carries whatever value it held before.
-            Plx_Kontakte(Plx_KontInd + 1) = MelParmValue(UKippJ)
+            Plx_Kontakte(Plx_KontInd + 1) = MelParmValue(MelParmInd)
 
             Call P54_Plx_KontIndErhoehen()
 
-        Next UKippJ
+        Next MelParmInd
 
         'Parameterblock Kontakt-Ziel (Anfang):
         Plx_Kontakte(Plx_KontInd) = "*AnfZie*"
@@ -200,11 +199,11 @@ Partial Public Class Form12_Automatic
         End If
 
         'KonParmValue(26): Kontaktziel aus Ziel-Nummer
-        Dim Top3 As Short
-        ' Top3 starts at 0 on each call and P50 leaves it unchanged when the number is not found,
+        Dim KonZiel As Short
+        ' KonZiel starts at 0 on each call and P50 leaves it unchanged when the number is not found,
         ' so a missing target becomes "0" with no error.
-        Call P50_KontaktZielAusSybNr((PlanEx_Main.Tak_ZielNr(x)), Top3)
-        StrArg = Top3.ToString
+        Call P50_KontaktZielAusSybNr((PlanEx_Main.Tak_ZielNr(x)), KonZiel)
+        StrArg = KonZiel.ToString
         Call P11_PunktKommaWandlung("KtoP", StrArg)
         KonParmValue(26) = StrArg
 
@@ -337,9 +336,9 @@ Ausgabe:
 
         Dim i, j As Byte
         Dim Zgst As String
-        Dim Hbh, Elan2 As Short
+        Dim Hbh, Zi1 As Short
         Dim ch, St As String
-        Dim Delay As Single
+        Dim KontPos As Single
         Const UKZaehl As Single = 100
 
         '----- FilterBedingung, wenn vorhanden, merken und formatieren -----
@@ -383,17 +382,17 @@ Siehe_Sperl:
                 ch = "#" + Mid(PlanEx_Main.Tak_Filter(x), 4, Hbh)
 
                 'in Zugtabelle suchen
-                For Elan2 = 0 To (PlanEx_Main.ZugInd - 1)
+                For Zi1 = 0 To (PlanEx_Main.ZugInd - 1)
                     ' This is a prefix match, so "#12" also matches an entry "#123x".
-                    If Len(ch) <= Len(RTrim(PlanEx_Main.ZugTab(Elan2))) Then
-                        If ch = Mid(PlanEx_Main.ZugTab(Elan2), 1, Len(ch)) Then
+                    If Len(ch) <= Len(RTrim(PlanEx_Main.ZugTab(Zi1))) Then
+                        If ch = Mid(PlanEx_Main.ZugTab(Zi1), 1, Len(ch)) Then
                             'gefunden:
                             Call P80_GesetzteKontakteMerken(x, PlanEx_Main.Tak_Filter(x), Hbh)
                             PlanEx_Main.Tak_Filter(x) = Mid(PlanEx_Main.Tak_Filter(x), 4, Hbh) 'alles hinter dem Operator-Kz
                             GoTo Weiter
                         End If
                     End If
-                Next Elan2
+                Next Zi1
 
                 'nicht gefunden: kein Kontakt
                 Exit Sub
@@ -415,8 +414,8 @@ Weiter:
         '----- Kontakt-Parameterliste mit Daten füllen -----
 
         'UmkParmValue(0): X-Position in EEP-Entfernungseinheit
-        Delay = PlanEx_Main.Tak_AdrInGleis(x) * UKZaehl
-        St = Delay.ToString
+        KontPos = PlanEx_Main.Tak_AdrInGleis(x) * UKZaehl
+        St = KontPos.ToString
         Call P11_PunktKommaWandlung("KtoP", St)
 
         UmkParmValue(0) = St
@@ -493,9 +492,9 @@ Weiter:
 
         Dim i, j As Byte
         Dim s, Zgst As String
-        Dim Hbh, Elan2 As Short
+        Dim Hbh, Zi1 As Short
         Dim ch, St As String
-        Dim Delay As Single
+        Dim KontPos As Single
         Const UKZaehl As Single = 100
         Dim SoundNr As String
 
@@ -530,16 +529,16 @@ Siehe_Sperl:
                 ch = "#" + Mid(PlanEx_Main.Tak_Filter(x), 4, Hbh)
 
                 'in Zugtabelle suchen
-                For Elan2 = 0 To (PlanEx_Main.ZugInd - 1)
-                    If Len(ch) <= Len(RTrim(PlanEx_Main.ZugTab(Elan2))) Then
-                        If ch = Mid(PlanEx_Main.ZugTab(Elan2), 1, Len(ch)) Then
+                For Zi1 = 0 To (PlanEx_Main.ZugInd - 1)
+                    If Len(ch) <= Len(RTrim(PlanEx_Main.ZugTab(Zi1))) Then
+                        If ch = Mid(PlanEx_Main.ZugTab(Zi1), 1, Len(ch)) Then
                             'gefunden:
                             Call P80_GesetzteKontakteMerken(x, PlanEx_Main.Tak_Filter(x), Hbh)
                             PlanEx_Main.Tak_Filter(x) = Mid(PlanEx_Main.Tak_Filter(x), 4, Hbh) 'alles hinter dem Operator-Kz
                             GoTo Weiter
                         End If
                     End If
-                Next Elan2
+                Next Zi1
 
                 'nicht gefunden: kein Kontakt
                 Exit Sub
@@ -561,8 +560,8 @@ Weiter:
         '----- Kontakt-Parameterliste mit Daten füllen -----
 
         'UmkParmValue(0): X-Position in EEP-Entfernungseinheit
-        Delay = PlanEx_Main.Tak_AdrInGleis(x) * UKZaehl
-        St = Delay.ToString
+        KontPos = PlanEx_Main.Tak_AdrInGleis(x) * UKZaehl
+        St = KontPos.ToString
         Call P11_PunktKommaWandlung("KtoP", St)
 
         UmkParmValue(0) = St
