@@ -357,7 +357,6 @@ Partial Public Class Form12_Automatic
         'Die gesetzten Kaontakte je "Fz" werden gemerkt
         Dim tx As Byte
         Dim AscZei As Byte
-        Dim KoiSIR As Short
 
         ' The first character picks the row. A-Z (65-90) map to 0-25 and a-z (97-122) to 26-51, so
         ' "C" gives 2 and "c" gives 28. A first character below "A" makes the row negative and the

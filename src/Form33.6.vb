@@ -6,7 +6,6 @@ Partial Public Class Form33
 	Inherits System.Windows.Forms.Form
 
 	Private Sub P22B_KnotenNummerFeststellen(ByVal x As Byte, ByVal Funktion As Char, ByVal Symbol_Knoten As String, ByRef KnotenStop As Char, ByVal k As Byte, ByRef KnotenNr As Short)
-		Dim ua As Byte
 		'getrennten Weg feststellen
 		Select Case x
 			Case 0
@@ -38,7 +37,6 @@ Partial Public Class Form33
 	End Sub
 	
 	Private Sub P22C_KnotenAusgaengeVerwalten(ByVal KnotenNr As Short, ByVal PosX As Byte, ByVal PosY As Byte, ByVal KnotenStop As Char)
-		Dim ua As Char
 		
 		'höchste Knotennummer verwalten
 		If KnotenNr > KnotenAnzGes Then

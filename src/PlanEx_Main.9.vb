@@ -44,7 +44,6 @@ Partial Public Class PlanEx_Main
         Dim x As Byte
         Dim y As Byte
         Dim i As Short
-        Dim const3001 As Byte
 
         Dim FehlerFenster As Form7
         Dim Titel As String
@@ -589,7 +588,6 @@ Partial Public Class PlanEx_Main
                     If GlAnl_Ausrichtung(i, y) = 0 Or GlAnl_Ausrichtung(i, y) = 1 Then           ' nördlich
                         If i > 0 AndAlso (GlAnl_GleisSymbol(i - 1, y) = 0 Or GlAnl_GleisSymbol(i - 1, y) = 12 Or GlAnl_GleisSymbol(i - 1, y) = 14) Then
                             ' alles OK
-                            const3001 = 0
                         Else
 
                             GlAnl_FehlerNr(i, y) = 9
@@ -603,7 +601,6 @@ Partial Public Class PlanEx_Main
                     Else        ' sind also südlich
                         If i < 100 AndAlso (GlAnl_GleisSymbol(i + 1, y) = 0 Or GlAnl_GleisSymbol(i + 1, y) = 12 Or GlAnl_GleisSymbol(i + 1, y) = 14) Then
                             ' alles OK
-                            const3001 = 0
                         Else
 
                             GlAnl_FehlerNr(i, y) = 9
