@@ -53,7 +53,7 @@ Partial Public Class Form12_Automatic
                     Xml_Value(Ix + 3) = GlAnl_GlHoehe.ToString
                 Else
                     ' Everything not on circuit "G" is set to height -5000.
-                    Xml_Value(Ix + 3) = CStr(-5000)
+                    Xml_Value(Ix + 3) = "-5000"
                 End If
                 Exit For
             End If

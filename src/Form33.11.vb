@@ -252,7 +252,7 @@ Partial Public Class Form33
         'und vergrößert die Arrays für gemeinsame PassZie bei Bedarf
         ' A U F R U F : P14
         ' X X X X X X :
-        xK += CType(1, Short)
+        xK += 1
         If xK > PlanEx_Main.DiPla_DimGemPassZie Then
             PlanEx_Main.DiPla_DimGemPassZie += 10
             ReDim Preserve _
@@ -276,7 +276,7 @@ Partial Public Class Form33
         'und vergrößert die Arrays für den Transfer der Ploikennummern bei Bedarf
         ' A U F R U F : P14
         ' X X X X X X :
-        xW += CType(1, Short)
+        xW += 1
         ' WeiGleisNr and WeiGleisGrust are grown together so they stay the same length.
         If xW > PlanEx_Main.WeiGleisNrDim Then
             PlanEx_Main.WeiGleisNrDim += 10
@@ -347,7 +347,7 @@ Partial Public Class Form33
             ReDim Preserve GBS_Knoten_AnzVerwend(KnotenNr)
             GBS_Knoten_AnzVerwend_Dim = CType(KnotenNr, Byte)
         End If
-        GBS_Knoten_AnzVerwend(KnotenNr) += CType(1, Byte)
+        GBS_Knoten_AnzVerwend(KnotenNr) += 1
     End Sub
     ''' <summary>
     ''' Here the bound is a Short, but each use count is still a Byte, so a 256th use of one Weiche
@@ -362,7 +362,7 @@ Partial Public Class Form33
             ReDim Preserve GBS_Weichen_AnzVerwend(WeicheNr)
             GBS_Weichen_AnzVerwend_Dim = WeicheNr
         End If
-        GBS_Weichen_AnzVerwend(WeicheNr) += CType(1, Byte)
+        GBS_Weichen_AnzVerwend(WeicheNr) += 1
     End Sub
     Private Sub P3224_GBSWeiStraPassZieInd_Einstellen()
         'GBSWeiStraPassZieInd festlegen 

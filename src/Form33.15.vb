@@ -167,7 +167,7 @@ Partial Public Class Form33
         Till_Rad = 3
         Nachlauf = 9
         Adr_Hoehe = Adr_Hoehe - 100
-        P66_GleisParameter(BlockFileStream, CSng(200), Adr_Hoehe, LfdIdNr_Blocksegment, _
+        P66_GleisParameter(BlockFileStream, 200, Adr_Hoehe, LfdIdNr_Blocksegment, _
                                 Till_Rad, Nachlauf, z2, z3, 1, GBS_AnzGleiseProGBSZeile, 1, yh)
 
         ' - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - -

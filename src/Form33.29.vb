@@ -36,7 +36,7 @@ Partial Public Class Form33
                 ' Column 4 is a separator and the text runs from column 5 to the end. Example:
                 ' "ABC Text" gives "ABC" and "Text".
                 Kno_Z(KnotNrZ) = Mid(Zeile, 5)
-                KnotNrZ += CType(1, Byte)
+                KnotNrZ += 1
             End If
         End While
         Finally
@@ -63,7 +63,7 @@ Partial Public Class Form33
                 Kno_QBLs(KnotNrZ) = CChar(Mid(Zeile, 12, 1))
                 Kno_QCLs(KnotNrZ) = CChar(Mid(Zeile, 15, 1))
                 Kno_QDLs(KnotNrZ) = CChar(Mid(Zeile, 18, 1))
-                KnotNrZ += CType(1, Byte)
+                KnotNrZ += 1
             End If
         End While
         Finally
@@ -81,7 +81,7 @@ Partial Public Class Form33
             If (Mid(Zeile, 1, 1) <> "-") Then
                 Kno_SymAQ(KnotNrZ) = Mid(Zeile, 1, 4)
                 Kno_GART(KnotNrZ) = Mid(Zeile, 6, 4)
-                KnotNrZ += CType(1, Byte)
+                KnotNrZ += 1
             End If
         End While
         Finally
@@ -133,7 +133,7 @@ Partial Public Class Form33
                 Zeile = StreamReaderDatei.ReadLine
                 If (Mid(Zeile, 1, 1) <> "-") Then
                     SchaScheDKW(KnotNrZ) = Trim(Zeile)
-                    KnotNrZ += CType(1, Byte)
+                    KnotNrZ += 1
                 End If
             End While
             Finally
@@ -294,7 +294,7 @@ Partial Public Class Form33
                     P99_FehlerBehandlung()
                     KzFehler = True
                 Else
-                    SteuerGleisZielNr = SteuerGleisZielNr + CType(1, Short)
+                    SteuerGleisZielNr = SteuerGleisZielNr + 1
                 End If
             Case "G"c
                 ' The check comes before counting, so the highest number handed out is 9000. On
@@ -307,7 +307,7 @@ Partial Public Class Form33
                     P99_FehlerBehandlung()
                     KzFehler = True
                 Else
-                    GBSGleisZielNr = GBSGleisZielNr + CType(1, Short)
+                    GBSGleisZielNr = GBSGleisZielNr + 1
                 End If
         End Select
     End Sub

@@ -218,7 +218,7 @@ Partial Public Class Form5
         SWParameter.WriteLine(DatenZeile)
         DatenZeile = "PlanColor =" & CStr(PlanEx_Main.GrundFarbeNr)
         SWParameter.WriteLine(DatenZeile)
-        DatenZeile = "EigColor  =" & CStr(PlanEx_Main.EigColor)
+        DatenZeile = "EigColor  =" & PlanEx_Main.EigColor
         SWParameter.WriteLine(DatenZeile)
         DatenZeile = "KonstRast =" & CStr(KZSymboleAufg)
         SWParameter.WriteLine(DatenZeile)
@@ -226,33 +226,33 @@ Partial Public Class Form5
         SWParameter.WriteLine(DatenZeile)
         DatenZeile = "BSAufl    =" & CStr(PlanEx_Main.BSAufl)
         SWParameter.WriteLine(DatenZeile)
-        DatenZeile = "TempGlId  =" & CStr(TempGleisId)
+        DatenZeile = "TempGlId  =" & TempGleisId
         SWParameter.WriteLine(DatenZeile)
-        DatenZeile = "TempStrId =" & CStr(TempStrGlId)
+        DatenZeile = "TempStrId =" & TempStrGlId
         SWParameter.WriteLine(DatenZeile)
-        DatenZeile = "SteuStrId =" & CStr(SteuStrId)
+        DatenZeile = "SteuStrId =" & SteuStrId
         SWParameter.WriteLine(DatenZeile)
-        DatenZeile = "WendeStrId=" & CStr(WendeStrId)
+        DatenZeile = "WendeStrId=" & WendeStrId
         SWParameter.WriteLine(DatenZeile)
-        DatenZeile = "TemWeStrId=" & CStr(TempWendeStrId)
+        DatenZeile = "TemWeStrId=" & TempWendeStrId
         SWParameter.WriteLine(DatenZeile)
-        DatenZeile = "SigNameE  =" & CStr(SigNameV_E)
+        DatenZeile = "SigNameE  =" & SigNameV_E
         SWParameter.WriteLine(DatenZeile)
-        DatenZeile = "SigNameA  =" & CStr(SigNameV_A)
+        DatenZeile = "SigNameA  =" & SigNameV_A
         SWParameter.WriteLine(DatenZeile)
-        DatenZeile = "SigNameKoE=" & CStr(SigNameV_KoE)
+        DatenZeile = "SigNameKoE=" & SigNameV_KoE
         SWParameter.WriteLine(DatenZeile)
-        DatenZeile = "SigNameKoA=" & CStr(SigNameV_KoA)
+        DatenZeile = "SigNameKoA=" & SigNameV_KoA
         SWParameter.WriteLine(DatenZeile)
-        DatenZeile = "SigNameUns=" & CStr(SigNameV_Unsi)
+        DatenZeile = "SigNameUns=" & SigNameV_Unsi
         SWParameter.WriteLine(DatenZeile)
         ' The format sets a minimum number of digits and pads with zeros, so 5 becomes "0005".
         ' Larger values keep all their digits.
-        DatenZeile = "WendeVerz =" & CStr(Vor_WendeVerz.ToString("0000"))
+        DatenZeile = "WendeVerz =" & Vor_WendeVerz.ToString("0000")
         SWParameter.WriteLine(DatenZeile)
-        DatenZeile = "AnmeldVerz=" & CStr(Vor_AnmeldeVerz.ToString("0000"))
+        DatenZeile = "AnmeldVerz=" & Vor_AnmeldeVerz.ToString("0000")
         SWParameter.WriteLine(DatenZeile)
-        DatenZeile = "SignalVerz=" & CStr(Vor_SignalFreigVerz.ToString("00"))
+        DatenZeile = "SignalVerz=" & Vor_SignalFreigVerz.ToString("00")
         SWParameter.WriteLine(DatenZeile)
         DatenZeile = "GlStilId  =" & Vor_GleisId.ToString("000")
         SWParameter.WriteLine(DatenZeile)
@@ -269,11 +269,11 @@ Partial Public Class Form5
         SWParameter.WriteLine(DatenZeile)
         DatenZeile = "LgBahnst  =" & Vor_LgBahnst.ToString("000")
         SWParameter.WriteLine(DatenZeile)
-        DatenZeile = "MaxLaenge =" & CStr(Vor_MaxLaenge.ToString("000"))
+        DatenZeile = "MaxLaenge =" & Vor_MaxLaenge.ToString("000")
         SWParameter.WriteLine(DatenZeile)
-        DatenZeile = "MaxBreite =" & CStr(Vor_MaxBreite.ToString("000"))
+        DatenZeile = "MaxBreite =" & Vor_MaxBreite.ToString("000")
         SWParameter.WriteLine(DatenZeile)
-        DatenZeile = "BauAusPrae=" & CStr(Vor_Bauausprae.ToString("0"))
+        DatenZeile = "BauAusPrae=" & Vor_Bauausprae.ToString("0")
         SWParameter.WriteLine(DatenZeile)
 
         'Weichenschalten möglich?

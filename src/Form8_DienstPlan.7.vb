@@ -133,7 +133,7 @@ Entfernung_Ermittelt:
 
                 If PlanEx_Main.GlAnl_GleisSymbol(StartGleisX, StartGleisY) = 2 Then
                     If PlanEx_Main.GlAnl_Ausrichtung(StartGleisX, StartGleisY) = 0 Or PlanEx_Main.GlAnl_Ausrichtung(StartGleisX, StartGleisY) = 3 Then
-                        StrStepY = CShort(-1)
+                        StrStepY = -1
                     Else
                         StrStepY = 1
                     End If
@@ -145,13 +145,13 @@ Entfernung_Ermittelt:
                     GoTo FehlerAusgang_3
                 End If
                 KzZielRicht_WO = "W"c
-                StrStepX = CShort(-1)
+                StrStepX = -1
 
                 If PlanEx_Main.GlAnl_GleisSymbol(StartGleisX, StartGleisY) = 2 Then
                     If PlanEx_Main.GlAnl_Ausrichtung(StartGleisX, StartGleisY) = 0 Or PlanEx_Main.GlAnl_Ausrichtung(StartGleisX, StartGleisY) = 3 Then
                         StrStepY = 1
                     Else
-                        StrStepY = CShort(-1)
+                        StrStepY = -1
                     End If
                 Else
                     StrStepY = 0
@@ -169,7 +169,7 @@ Entfernung_Ermittelt:
             ' With KzWegZwei set, xWeg keeps its value from the previous call, and the route
             ' continues after the existing segments.
             If KzWegZwei = False Then
-                xWeg = CByte(0)
+                xWeg = 0
             End If
 
             ' With WegVorschrift set, planning resumes at the stored segment xWeg_Aufsatz, not one
@@ -418,7 +418,7 @@ Weg_Postensuche:
             '-keinen Weg mehr gefunden, irgendwie nicht weiter geht--> Zurücklaufen-
             '----------------------------------------------------
 
-            If xWeg = CByte(0) Then
+            If xWeg = 0 Then
                 For iy = 0 To CByte(PlanEx_Main.DiPla_DimWeg - 1)
                     If PlanEx_Main.DiPla_Weg_X(PlanEx_Main.DiPla_Index, PlanEx_Main.DiPla_IndexZielGl, iy) = 255 Then Exit For
                     PlanEx_Main.DiPla_Weg_N(PlanEx_Main.DiPla_Index, PlanEx_Main.DiPla_IndexZielGl, iy) = False
@@ -465,7 +465,7 @@ Weg_Postensuche:
             Next
 
 
-            If Not xWeg = CByte(0) Then
+            If Not xWeg = 0 Then
                 ' The previous segment's Y is passed on as the former row for the next proposal
                 ' step. At segment 0 the current row is used.
                 StrY_Alt = PlanEx_Main.DiPla_Weg_Y(PlanEx_Main.DiPla_Index, PlanEx_Main.DiPla_IndexZielGl, CByte(xWeg - 1))
