@@ -256,7 +256,7 @@ L_Schleife1:
                         StrY -= CShort(1)
                         PlanEx_Main.DiPla_Weg_W(PlanEx_Main.DiPla_Index, PlanEx_Main.DiPla_IndexZielGl, xWeg) = "N"c
                     Else
-                        'Mehrere Wege möglich, Wahl über:Methode --> Fahrstrasse im Step 15
+                        'Mehrere Wege möglich, Wahl über:Methode --> Fahrstrasse
                         PlanEx_Main.DiPla_Weg_V(PlanEx_Main.DiPla_Index, PlanEx_Main.DiPla_IndexZielGl, xWeg) = "A"c
 
                         If KzFahrStr_L = True Then
