@@ -1709,7 +1709,7 @@ Partial Class Form5
         Me.TabControl1.ResumeLayout(False)
         Me.ResumeLayout(False)
 
-        'Button5 (Standardwerte) hat in Form5.3.vb keine Handles-Klausel
+        'Button5 (Standardwerte) hat in Form5.Eingabefelder.vb keine Handles-Klausel
         AddHandler Me.Button5.Click, AddressOf Me.Button5_Click
 
     End Sub

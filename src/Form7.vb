@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 
 ''' <summary>
-''' Fehlerliste der Validierung der Gleisanlage (PlanEx_Main.9.vb): ListBox1 bekommt je Fehler
+''' Fehlerliste der Validierung der Gleisanlage (PlanEx_Main.AnlagenValidierung.vb): ListBox1 bekommt je Fehler
 ''' eine Zeile "Nr.nnn;X=nnn;Y=nnn;Text", TextBox1 den Meldungscode.
 ''' </summary>
 Partial Public Class Form7
