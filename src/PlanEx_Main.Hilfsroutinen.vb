@@ -87,24 +87,14 @@ Partial Public Class PlanEx_Main
 
         'Registry Einträge lesen und prüfen auf Aktualität
         RegistryEintrag = Registry.ClassesRoot.OpenSubKey("Software\Software Untergrund\EEXP", False)
-        If RegistryEintrag Is Nothing Then
-            P98_FehlerBehandlungGrundstellen()
-            Fehl_Art = "A"c
-            Fehl_Code = "A-C01-P9000"
-            Fehl_Detail = True
-            P99_FehlerBehandlung()
-            KzFehler = True
-            Exit Sub
+        If RegistryEintrag IsNot Nothing Then
+            ' The trailing backslash lets the style paths below be appended directly.
+            Pfad_EEP = RegistryEintrag.GetValue("ResBase") & "\"
+            EEP_Version = RegistryEintrag.GetValue("VERSION")
+            RegistryEintrag.Close()
         End If
-        ' The trailing backslash lets the style paths below be appended directly.
-        Pfad_EEP = RegistryEintrag.GetValue("ResBase") & "\"
-        RegistryEintrag.Close()
-
-        RegistryEintrag = Registry.ClassesRoot.OpenSubKey("Software\Software Untergrund\EEXP", False)
-        EEP_Version = RegistryEintrag.GetValue("VERSION")
-        RegistryEintrag.Close()
         ' Pads to six digits before the text comparison. Only the two listed values pass; any
-        ' other version shows A-C01-P9000 and sets KzFehler.
+        ' other version, and a missing key (version 0), shows A-C01-P9000 and sets KzFehler.
         EEP_VERS = EEP_Version.ToString("000000")
 
         Select Case EEP_VERS
