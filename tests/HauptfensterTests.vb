@@ -102,6 +102,28 @@ Public Class HauptfensterTests
     End Sub
 
     <Fact>
+    Public Sub Start_ohne_EEP_meldet_die_nicht_unterstuetzte_Version()
+        Dim Schluessel As String = "Software\Software Untergrund\EEXP"
+        Dim k = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(Schluessel)
+        Dim ResBase = k.GetValue("ResBase"), Version = k.GetValue("VERSION")
+        k.Close()
+        Microsoft.Win32.Registry.ClassesRoot.DeleteSubKeyTree(Schluessel)
+        Try
+            Dim KzFehler As Boolean
+            Dim Codes = Antworten(Of Form28)("OK")
+            P90_RegistryEintraege(KzFehler, Hauptform)
+            Assert.True(KzFehler)
+            Assert.Equal({"A-C01-P9000"}, Codes.ToArray())
+        Finally
+            Ende()
+            k = Microsoft.Win32.Registry.ClassesRoot.CreateSubKey(Schluessel)
+            k.SetValue("ResBase", ResBase)
+            k.SetValue("VERSION", Version, Microsoft.Win32.RegistryValueKind.DWord)
+            k.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Start_ohne_Freischaltungsdatei_beantragt_per_EMail_und_schliesst_das_Hauptfenster()
         Dim Fsc As String = Pfad_PlanEx & "Plx261.fsc"
         Dim Antrag As String = "", Lizenz As String = ""
