@@ -259,16 +259,7 @@ Partial Public Class Form3_Main
                 Me.Close()
                 Exit Sub
             End Try
-            If aryFi.Length = 0 Then
-                P98_FehlerBehandlungGrundstellen()
-                Fehl_Art = "E"
-                Fehl_Code = "E-F03-FL005"
-                Fehl_Detail = True
-                P99_FehlerBehandlung()
-                Me.Close()
-                Exit Sub
-            End If
-
+            ' An empty folder, like one without any .ini file, is reported after the loop (FL005).
             SignaleAnz = aryFi.Length - 1
             ReDim Signale(0 To SignaleAnz)
 
