@@ -249,44 +249,37 @@ Public Class DienstplanTests
     <Fact>
     Public Sub Speichern_unter_legt_die_Anlage_unter_neuem_Namen_ab()
         Dim Di = LeiterMitPlan("TcUnter")
+        Dim Lang = "TcKopie" & New String("x"c, 50)
+        Dim LangDatei = Pfad_PlanEx & "Anlagen_20\" & Lang & ".plx"
+        Dim Ausserhalb = Path.Combine(Path.GetTempPath(), "TcAusserhalb.plx")
+        ' "Speichern unter": im Dialog wird der vorgeschlagene Name (Anfang Alt) durch Neu ersetzt
+        Dim SpeichernUnter = Function(Alt As String, Neu As String) As String()
+                                 Antworte("DialogForm", Sub(f)
+                                                            For Each c As ComboBox In Alle(Of ComboBox)(f)
+                                                                If c.Text.StartsWith(Alt) Then c.Text = Neu
+                                                            Next
+                                                            Knopf(f, "Save")
+                                                        End Sub)
+                                 Return Melden(Sub() Di.PlanExAnlageSpeichernUnterToolStripMenuItem.PerformClick(), "OK")
+                             End Function
         Try
-            Antworte("DialogForm", Sub(f)
-                                       For Each c As ComboBox In Alle(Of ComboBox)(f)
-                                           If c.Text.StartsWith("TcUnter") Then c.Text = "TcKopie.plx"
-                                       Next
-                                       Knopf(f, "Save")
-                                   End Sub)
-            Melden(Sub() Di.PlanExAnlageSpeichernUnterToolStripMenuItem.PerformClick(), "OK")
+            SpeichernUnter("TcUnter", "TcKopie.plx")
             Assert.Equal("TcKopie", GlAnl_Name)
             Assert.Equal("TcKopie", Di.GroupBox5.Text)
             Assert.Contains("Name=TcKopie", File.ReadAllText(Pfad_PlanEx & "Anlagen_20\TcKopie.plx"))
 
             ' ein Name über 50 Zeichen wird ganz übernommen
-            Dim Lang = "TcKopie" & New String("x"c, 50)
-            Dim Ausserhalb = Path.Combine(Path.GetTempPath(), "TcAusserhalb.plx")
-            Antworte("DialogForm", Sub(f)
-                                       For Each c As ComboBox In Alle(Of ComboBox)(f)
-                                           If c.Text.StartsWith("TcKopie") Then c.Text = Lang & ".plx"
-                                       Next
-                                       Knopf(f, "Save")
-                                   End Sub)
-            Melden(Sub() Di.PlanExAnlageSpeichernUnterToolStripMenuItem.PerformClick(), "OK")
+            SpeichernUnter("TcKopie", Lang & ".plx")
             Assert.Equal(Lang, GlAnl_Name)
-            Assert.True(File.Exists(Pfad_PlanEx & "Anlagen_20\" & Lang & ".plx"))
+            Assert.True(File.Exists(LangDatei))
 
             ' außerhalb von Anlagen_20 wird nach der Meldung nichts gespeichert
-            File.Delete(Pfad_PlanEx & "Anlagen_20\" & Lang & ".plx")
-            Antworte("DialogForm", Sub(f)
-                                       For Each c As ComboBox In Alle(Of ComboBox)(f)
-                                           If c.Text.StartsWith("TcKopie") Then c.Text = Ausserhalb
-                                       Next
-                                       Knopf(f, "Save")
-                                   End Sub)
-            Assert.Equal({"A-F08-P2200"}, Melden(Sub() Di.PlanExAnlageSpeichernUnterToolStripMenuItem.PerformClick(), "OK"))
-            Assert.False(File.Exists(Pfad_PlanEx & "Anlagen_20\" & Lang & ".plx"))
+            File.Delete(LangDatei)
+            Assert.Equal({"A-F08-P2200"}, SpeichernUnter("TcKopie", Ausserhalb))
+            Assert.False(File.Exists(LangDatei))
             Assert.False(File.Exists(Ausserhalb))
         Finally
-            Schliessen(Di, "TcUnter", "TcKopie", "TcKopie" & New String("x"c, 50))
+            Schliessen(Di, "TcUnter", "TcKopie", Lang)
         End Try
     End Sub
 
