@@ -474,8 +474,8 @@ BlockboxAnzeigen:
         Dim BlockX As Byte = 0
         Dim BlockY As Byte = 0
         ' Hovering only displays the square under the pointer and never changes Posx or Posy. A
-        ' quotient outside 0..255 does not fit a Byte and raises an overflow error at this
-        ' assignment.
+        ' pointer outside squares 0..255, as in a drag past the picture's edge, shows nothing.
+        If e.X < 0 Or e.Y < 0 Or e.X \ GrPlanQua > 255 Or e.Y \ GrPlanQua > 255 Then Exit Sub
         BlockX = e.X \ GrPlanQua              ' Gitterquadrat x-Position ermitteln
         BlockY = e.Y \ GrPlanQua              ' Gitterquadrat y-Position ermitteln
         TextBox9.Text = BlockX.ToString("000") ' Blockbox aktualisieren

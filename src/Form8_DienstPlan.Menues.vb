@@ -371,12 +371,13 @@ Partial Public Class Form8_DienstPlan
 #Region "Ansichten - Verschieben"
     ''' <summary>
     ''' Integer division turns the pointer position into a grid cell; with GrPlanQua = 8, e.X = 100
-    ''' gives column 12, shown as "012". GrPlanQua must not be 0, and the cell must fit a Byte (0 to
-    ''' 255) or the assignment throws.
+    ''' gives column 12, shown as "012". GrPlanQua must not be 0. A pointer outside cells 0 to 255,
+    ''' as in a drag past the picture's edge, shows nothing.
     ''' </summary>
     Private Sub PictureBox8_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox8.MouseMove
         Dim Xxx As Byte = 0
         Dim Yyy As Byte = 0
+        If e.X < 0 Or e.Y < 0 Or e.X \ GrPlanQua > 255 Or e.Y \ GrPlanQua > 255 Then Exit Sub
         Xxx = e.X \ GrPlanQua
         Yyy = e.Y \ GrPlanQua
         ' The column goes to TextBox2 and the row to TextBox1, not in name order.

@@ -838,6 +838,10 @@ Public Class DienstplanTests
             Assert.Equal(17, CInt(GrPlanQua))
             Zelle(Di.PictureBox8, 2, 3)
             Assert.Equal(0, CInt(DiPla_StartGleis(0)))
+            For Each y In {3 * GrPlanQua, -3 * GrPlanQua}   ' über dem Gleisbild, dann darüber hinaus gezogen
+                GetType(Control).GetMethod("OnMouseMove", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Di.PictureBox8, {New MouseEventArgs(MouseButtons.Left, 0, 2 * GrPlanQua, y, 0)})
+                Assert.Equal({"002", "003"}, {Di.TextBox2.Text, Di.TextBox1.Text})
+            Next
         Finally
             Schliessen(Di, "TcZoom")
             ZoomStufe = Stufe

@@ -408,6 +408,8 @@ Public Class EditorTests
             Assert.Equal(1, GlAnl_Markiert(5, 5))
             Assert.True(KoSym_KzAktiviert(6))
             Assert.Equal({"005", "005"}, {f.TextBox9.Text, f.TextBox10.Text})
+            Ausloesen(f.PictureBox8, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, -3 * GrPlanQua, 2, 0))   ' Ziehen über den linken Rand
+            Assert.Equal({"005", "005"}, {f.TextBox9.Text, f.TextBox10.Text})
             Klick(f, 8, 8)                      ' leer: Position bleibt 5/5
             Assert.Equal({5, 5}, {CInt(Posx), CInt(Posy)})
             Assert.Equal(0, GlAnl_Markiert(5, 5))
