@@ -660,7 +660,7 @@ Partial Public Class Form33
 
         ' Prio 3
         For i = 0 To DiPla_DimPassZie
-            If DiPla_KonfliktPassZieWeg1(d, z, i) <> 0 Then
+            If DiPla_KonfliktPassZie(d, z, i) <> 0 Then
                 AnzPassZieKonflikte += 1
             End If
         Next
