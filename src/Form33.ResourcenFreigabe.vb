@@ -576,9 +576,9 @@ L_water:
         End If
 
         Call P85_GleisendenFestlegen(GleisSymbol, GleisLaengenTyp)
-        ' With KzEndgleis "N", which P7065 can pass, neither Kon_AdrInGleis nor Richtung is set
-        ' here, so both keep their previous values. For "W" and "O" the position is either 3 from
-        ' the start or 3 before the capacity, e.g. GleisKap 10 gives 7.
+        ' KzEndgleis "N" reaches this only for a start on symbol 12, which has jumped past it. For
+        ' "W" and "O" the position is either 3 from the start or 3 before the capacity, e.g.
+        ' GleisKap 10 gives 7.
         Select Case KzEndgleis
             'EndIm Endgleis dreht die Lok
             Case "W"
@@ -691,8 +691,11 @@ L_WeiterMac:
                 PosX = StaZi_Gleis_X(DiPla_StartGleis(x))
                 PosY = StaZi_Gleis_Y(DiPla_StartGleis(x))
                 Call P7061_FeststellenObEndgleis(PosX, KzEndgleis)
-                ' Unlike P7060, this calls P7062 whatever the end-track result, including "N".
-                Call P7062_KontaktFuerGeschwindigkeitAusgaben("S", x, PosX, PosY, KzEndgleis)
+                ' As in P7060, an "N" result is dropped, except for a start on symbol 12, which
+                ' P7062 places itself.
+                If Not KzEndgleis = "N" Or GlAnl_GleisSymbol(PosX, PosY) = 12 Then
+                    Call P7062_KontaktFuerGeschwindigkeitAusgaben("S", x, PosX, PosY, KzEndgleis)
+                End If
 
             End If
         Next
