@@ -669,9 +669,9 @@ Partial Public Class PlanEx_Main
         intlauf2 = 0 : Do
             intLauf1 = 0 : Do                       ' Kopiere Symbol in Balken
                 gs = Graphics.FromImage(GlSym_Steu(intLauf1, intlauf2))
-                ' Two sets of 13 symbols share one strip, and set intlauf2 starts 420 pixels
-                ' further right. For example, set 1, symbol 2 starts at 420 + 2 × 35 = 490.
-                intposx = intlauf2 * 420 + intLauf1 * intSymbreite
+                ' Two sets of 13 symbols share one strip, and set intlauf2 starts 455 pixels
+                ' further right. For example, set 1, symbol 2 starts at 455 + 2 × 35 = 525.
+                intposx = intlauf2 * 455 + intLauf1 * intSymbreite
                 gs.DrawImage(imgSymbol, 0, 0, New Rectangle(intposx, intposy, _
                 intSymbreite, intSymHoehe), GraphicsUnit.Pixel)
             intLauf1 = intLauf1 + 1 : Loop Until intLauf1 > 12
